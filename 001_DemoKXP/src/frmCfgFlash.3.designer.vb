@@ -1,0 +1,56 @@
+Partial Class frmCfgFlash
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents lParCfg_13 As System.Windows.Forms.Label
+    Public WithEvents cmdSetCfg_40 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_30 As System.Windows.Forms.Label
+    Public WithEvents cmdSetCfg_31 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_02 As System.Windows.Forms.Label
+    Public WithEvents cmdSetCfg_32 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_14 As System.Windows.Forms.Label
+    Public WithEvents cmdSetCfg_02 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_15 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_03 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_16 As System.Windows.Forms.Label
+    Public WithEvents cmdSetCfg_01 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_04 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_10 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_05 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_09 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_21 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_06 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_22 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_08 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_23 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_07 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_24 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_07 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_25 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_08 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_26 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_06 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_27 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_09 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_28 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_05 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_29 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_17 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_30 As System.Windows.Forms.TextBox
+    Public WithEvents lParCfg_10 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_18 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_03 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_19 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_02 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_20 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_01 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_16 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_15 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_14 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_21 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_13 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_22 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_12 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_23 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_24 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_16 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class frmCfgFlash
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents cmdSetCfg_25 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_15 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_26 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_11 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_27 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_14 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_28 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_12 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_29 As System.Windows.Forms.Button
+    Public WithEvents eParCfg_13 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_30 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_20 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_19 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_18 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_17 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_57 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_55 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_58 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_59 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_56 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_60 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_61 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_62 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_63 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_57 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_58 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_59 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_60 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_61 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_62 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_55 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_63 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_56 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_57 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_58 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_59 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_60 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_61 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_62 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_63 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_55 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_56 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_53 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_54 As System.Windows.Forms.Label
+    Public WithEvents eParCfg_53 As System.Windows.Forms.TextBox
+    Public WithEvents eParCfg_54 As System.Windows.Forms.TextBox
+    Public WithEvents cmdSetCfg_53 As System.Windows.Forms.Button
+    Public WithEvents cmdSetCfg_54 As System.Windows.Forms.Button
+    Public WithEvents lParCfg_45 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_43 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_46 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_47 As System.Windows.Forms.Label
+    Public WithEvents lParCfg_44 As System.Windows.Forms.Label
+End Class
