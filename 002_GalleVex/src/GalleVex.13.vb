@@ -9,11 +9,6 @@ Partial Public Class GalleVex
     'OUTBOUND QUEUE TYPES
     '***********************************************************************************
     'Queue Discipline Types for outbound queues
-    Private Const MSG_QUEUE_TYPE_StopFastScan = &HB
-    Private Const MSG_QUEUE_TYPE_NetworkScanSetSlowScanClockPeriod = &HD
-    Private Const MSG_QUEUE_TYPE_NetworkScanSetSlowScanKeepAliveFactor = &HF
-    Private Const MSG_QUEUE_TYPE_NetworkScanGetSlowScanUpperAddress = &H11
-    Private Const MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start = &H13
 
     '***********************************************************************************
     'GENERAL

@@ -14,7 +14,6 @@ Partial Public Class GalleVex
     ''' pass 19 and the card commands pass 20, so changing
     ''' MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start also changes what the FIM commands send.
     ''' </summary>
-    Private Const PROD_NITGEN_ANSWER_LEN_MIN As Integer = MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start + 1 + 3
 
 #End Region
 

@@ -1,7 +1,6 @@
 Partial Public Class GalleVex
     Implements IDisposable
 
-    Private Const PROD_NITGEN_DEVICE_PASSWORD_STRING As String = "DEVICE_PASSWORD_PLACEHOLDER"
 
 
 

@@ -4,24 +4,18 @@ Partial Public Class GalleVex
     Implements IDisposable
 
     'Comparar con GALLEVEX.H del firmware
-    Private Const MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod As Integer = &H10
-    Private Const MSG_QUEUE_TYPE_NetworkScanGetSlowScanKeepAliveFactor As Integer = &H12
     ''' <summary>
     ''' Also the top index of the address tables in bGetLowestFreeAddress and
     ''' bGetHighestUsedAddress. Usable addresses are therefore 1 to 1022.
     ''' </summary>
-    Private Const MSG_QUEUE_TYPE_AnsReadCFG As Integer = &H3FE
-    Private Const MSG_QUEUE_TYPE_AnsWriteCFG As Integer = &H3FF
     ''' <summary>
     ''' Also used as the last index of m_NodeArray in every node loop. Changing it changes how many
     ''' slots are scanned, not just a message type.
     ''' </summary>
-    Private Const MSG_QUEUE_TYPE_AnsMifareValueRead As Integer = &H419
 
     ''' <summary>
     ''' Same value as MSG_QUEUE_TYPE_AnsReadCFG (1022). Fast scans use it as the upper address.
     ''' </summary>
-    Private Const PROD_SCAN_UPPER_ADDRESS_MAX As UInt32 = &H3FE   'RFU 20090413. ACTUALMENTE EL UPPER ADDRESS QUE EL USUARIO OBTIENE DE LA PUERTA DE COMUNICACION SE LIMITA A 1022
 
 
     'SCAN

@@ -3,10 +3,8 @@ Option Explicit On
 Partial Public Class GalleVex : Implements IDisposable
 
 
-    Private Const PROD_SCAN_UPPER_ADDRESS_MAX As UInteger = 1022
 
 
-    Private Property m_oKXP As KXP
 
 
 

@@ -365,6 +365,7 @@ Partial Public Class GalleVex
         m_NodeArray(uiNodeIdx).uiKeepAliveTimer_ds = NetworkScan_GetMaxKeepAliveTime()
 
         m_oThread_Execution_UpdateNodeFlash = New System.Threading.Thread(AddressOf Execution_UpdateNodeFlash_Thread)
+        m_oThread_Execution_UpdateNodeFlash.Name = "Execution_UpdateNodeFlash_Thread"
         m_oThread_Execution_UpdateNodeFlash.Start()
     End Function
 

@@ -5,6 +5,10 @@ Module TOC
     Private Const TOC_PIN_SIZE As UInt32 = 4
     Private Const TOC_TEMPLATE_FIM_SIZE As UInt32 = 404
     Private Const TOC_TEMPLATE_FIM_BODY_SIZE As UInt32 = 430
+    ' Identification types of TOC_CalSectorsForFIM: only BIO takes a template.
+    Public Const TOC_SECTORS_FIM_TYPE_NORMAL As Byte = &H0
+    Public Const TOC_SECTORS_FIM_TYPE_BIO As Byte = &H1
+    Public Const TOC_SECTORS_FIM_TYPE_FAKE As Byte = &H80
     ''' <summary>
     ''' Returns 0 and fills the ten sectors, or returns &amp;H12 and leaves the outputs untouched.
     ''' Type 1 needs a 404-byte template given as 808 hex characters. Types 0 and &amp;H80 ignore

@@ -215,7 +215,8 @@ Friend Class UDPClient
         Dim sourceEndpoint As New IPEndPoint(IPAddress.Any, 0)
 
         On Error Resume Next
-        While True
+        ' Disconnect clears m_oSocket, which ends the loop where Abort alone does not (Mono).
+        While m_oSocket IsNot Nothing
 
             Dim cause As Net.Sockets.SocketError = Net.Sockets.SocketError.Success
             ' The upper bound is 1050, so the buffer holds 1051 bytes, and a new buffer is
