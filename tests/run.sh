@@ -7,7 +7,7 @@ dotnet build Tests.vbproj -nologo -v q || exit 1
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
 cd bin/Debug/net48
-MONO_IOMAP=all xvfb-run -a mono "$runner" Tests.dll -parallel none "$@" 2>&1 | tee "$out"
+MONO_IOMAP=all timeout 3000 xvfb-run -a mono "$runner" Tests.dll -parallel none -noshadow "$@" 2>&1 | tee "$out"
 line=$(grep -E "Total: [0-9]+" "$out" | tail -n 1)
 total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line")
 errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")
