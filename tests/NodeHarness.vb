@@ -2,16 +2,51 @@ Imports System.Linq.Expressions
 Imports System.Reflection
 
 ''' <summary>
+''' The stand-in node program (stubs/KxpNode) on a port of its own, with the nodes given
+''' ("address:knetId:eui40[:range]" each).
+''' </summary>
+Public Class StandInNode
+    Implements IDisposable
+
+    Private Shared s_iNextPort As Integer = 47200
+    Public ReadOnly iPort As Integer
+    Private ReadOnly m_oNode As Process
+
+    Public Sub New(ByVal sNodes As String)
+        iPort = Interlocked.Add(s_iNextPort, 2)
+        Dim sDir As String = IO.Path.GetDirectoryName(GetType(StandInNode).Assembly.Location)
+        m_oNode = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(sDir, "KxpNode.exe") & """ " & iPort & " " & sNodes) With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        m_oNode.StandardOutput.ReadLine()   ' its banner: listening
+    End Sub
+
+    ''' <summary>
+    ''' Types a line on the stand-in's console and returns its reply.
+    ''' </summary>
+    Public Function Type(ByVal sLine As String) As String
+        m_oNode.StandardInput.WriteLine(sLine)
+        Return m_oNode.StandardOutput.ReadLine()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            m_oNode.StandardInput.WriteLine("quit")
+            If Not m_oNode.WaitForExit(3000) Then m_oNode.Kill()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>
 ''' Starts the stand-in node (stubs/KxpNode) with the nodes given, and a GalleVex on a UDP port to it
 ''' that has found them. Every GalleVex event is recorded as its name and arguments.
 ''' </summary>
 Public Class NodeHarness
     Implements IDisposable
 
-    Private Shared s_iNextPort As Integer = 47200
     Public ReadOnly GV As GalleVex.GalleVex
-    Public ReadOnly iNodePort As Integer
-    Private ReadOnly m_oNode As Process
+    Public ReadOnly Node As StandInNode
     Private ReadOnly m_lEvents As New List(Of Object())
 
     ''' <summary>
@@ -19,11 +54,7 @@ Public Class NodeHarness
     ''' fast scan is ended as soon as every node is connected.
     ''' </summary>
     Public Sub New(ByVal sNodes As String, Optional ByVal bScan As Boolean = True)
-        iNodePort = Interlocked.Add(s_iNextPort, 2)
-        Dim sDir As String = IO.Path.GetDirectoryName(GetType(NodeHarness).Assembly.Location)
-        m_oNode = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(sDir, "KxpNode.exe") & """ " & iNodePort & " " & sNodes) With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
-        m_oNode.StandardOutput.ReadLine()   ' its banner: listening
+        Node = New StandInNode(sNodes)
         GV = New GalleVex.GalleVex
         For Each oEvent As EventInfo In GetType(GalleVex.GalleVex).GetEvents()
             Dim aParams As ParameterExpression() = oEvent.EventHandlerType.GetMethod("Invoke").GetParameters().Select(Function(p) Expression.Parameter(p.ParameterType, p.Name)).ToArray()
@@ -83,21 +114,19 @@ Public Class NodeHarness
         End SyncLock
     End Function
 
-    ''' <summary>
-    ''' Types a line on the stand-in's console and returns its reply.
-    ''' </summary>
+    Public ReadOnly Property iNodePort As Integer
+        Get
+            Return Node.iPort
+        End Get
+    End Property
+
     Public Function Type(ByVal sLine As String) As String
-        m_oNode.StandardInput.WriteLine(sLine)
-        Return m_oNode.StandardOutput.ReadLine()
+        Return Node.Type(sLine)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         GV.Dispose()
-        Try
-            m_oNode.StandardInput.WriteLine("quit")
-            If Not m_oNode.WaitForExit(3000) Then m_oNode.Kill()
-        Catch ex As Exception
-        End Try
+        Node.Dispose()
     End Sub
 
 End Class

@@ -3,7 +3,7 @@
 # Prints the closing line "N passed, N failed".
 set -u
 cd "$(dirname "$0")"
-dotnet build Tests.vbproj -nologo -v q || exit 1
+dotnet build Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
 cd bin/Debug/net48

@@ -95,7 +95,7 @@ ChkValHex1:
         Dim dtNow As Object = Now()
         GetTimeInfo += Right("00" & LTrim(Str(Year(dtNow))), 2)
         GetTimeInfo += Right("00" & LTrim(Str(Month(dtNow))), 2)
-        GetTimeInfo += Right("00" & LTrim(Str(Day(dtNow))), 2)
+        GetTimeInfo += Right("00" & LTrim(Str(DateAndTime.Day(dtNow))), 2)
         GetTimeInfo += Right("00" & LTrim(Str(Hour(dtNow))), 2)    'Hour
         GetTimeInfo += Right("00" & LTrim(Str(Minute(dtNow))), 2)  'Minutes
         GetTimeInfo += Right("00" & LTrim(Str(Second(dtNow))), 2)  'Seconds

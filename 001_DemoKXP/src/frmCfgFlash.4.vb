@@ -4,14 +4,6 @@ Option Explicit On
 Partial Public Class frmCfgFlash
 	Inherits System.Windows.Forms.Form
 
-#Region "Constantes de Idiomas"
-    Const INI_MIS_WIN As Integer = 540
-    Const INI_MIS_ERR As Integer = 545
-    Const INI_MIS_CMD As Integer = 550
-    Const INI_MIS_CMD_TIP As Integer = 560
-    Const INI_MIS_PAR_LABEL As Integer = 570
-    Const INI_MIS_PAR_EDIT As Integer = 645
-#End Region
 
     '------------------------------------------------------------------------------
     Private Sub cmdShowCfgIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShowCfgIP.Click
@@ -112,9 +104,9 @@ Partial Public Class frmCfgFlash
         ' address, depending on m_bDirEUI64.
         If frmDemo.m_bDirEUI64 Then
             ' Tabs map to banks from 1, so tab index 0 resets bank 1.
-            ucRes = frmDemo.m_oGalleVex.LoadFactoryCFG(frmDemo.m_sDeviceEUI64, TabControl1.SelectedIndex + 1)
+            ucRes = frmDemo.m_oGalleVex.LoadFactoryCFG(frmDemo.m_sDeviceEUI64, CByte(TabControl1.SelectedIndex + 1))
         Else
-            ucRes = frmDemo.m_oGalleVex.LoadFactoryCFG(frmDemo.m_iDeviceAddress, TabControl1.SelectedIndex + 1)
+            ucRes = frmDemo.m_oGalleVex.LoadFactoryCFG(frmDemo.m_iDeviceAddress, CByte(TabControl1.SelectedIndex + 1))
         End If
         ' The result code is only reported, and the buttons are re-enabled whatever it is.
         frmDemo.SetMessage("LoadFactoryCFG(" & TabControl1.SelectedIndex + 1 & "): " & ucRes)

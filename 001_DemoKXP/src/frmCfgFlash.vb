@@ -60,7 +60,7 @@ Partial Public Class frmCfgFlash
 
     ''' <summary>
     ''' &amp;H21C is 540. The blocks below start at fixed offsets from it: errors at 545, button
-    ''' labels at 550, button tips at 560, parameter labels at 570 and parameter edits at 665.
+    ''' labels at 550, button tips at 560, parameter labels at 570 and parameter edits at 645.
     ''' </summary>
     Private Const INI_MIS_WIN As Integer = &H21C               ' Initial value address for control elements of window
     ''' <summary>
@@ -77,13 +77,13 @@ Partial Public Class frmCfgFlash
     ''' </summary>
     Private Const INI_MIS_CMD_TIP As Integer = INI_MIS_WIN + 20    ' Initial value address for tips of buttons
     ''' <summary>
-    ''' The label block has 95 slots (570 to 664). That covers the 63 parameters of CFG_NUM_PARAM
-    ''' before the edit block begins at 665.
+    ''' The label block has 75 slots (570 to 644). That covers the 63 parameters of CFG_NUM_PARAM
+    ''' before the edit block begins at 645.
     ''' </summary>
     Private Const INI_MIS_PAR_LABEL As Integer = INI_MIS_WIN + 30
-    Private Const INI_MIS_PAR_EDIT As Integer = INI_MIS_WIN + 125
+    Private Const INI_MIS_PAR_EDIT As Integer = INI_MIS_WIN + 105
     ''' <summary>
-    ''' Starting at 665, 150 entries reach 814. An offset moved above that would overlap this range.
+    ''' Each parameter list takes 150 entries: 75 labels, then 75 edit tips (570 to 719 for list 0).
     ''' </summary>
     Private Const NUM_MIS_PAR_EDIT As Integer = 150
 

@@ -1,0 +1,71 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' The program DemoKXP as its users start it: its main window (the default instance) on a UI
+''' thread of its own, with the stand-in node running. OnUi runs code on that thread.
+''' </summary>
+Public Class DemoHarness
+    Implements IDisposable
+
+    Public ReadOnly Node As StandInNode
+    Public Main As DemoKXP.frmDemoKXP
+    Private ReadOnly m_oUiThread As Thread
+
+    Public Sub New(ByVal sNodes As String)
+        Node = New StandInNode(sNodes)
+        Dim oShown As New ManualResetEvent(False)
+        m_oUiThread = New Thread(Sub()
+                                     Main = DemoKXP.My.MyProject.Forms.frmDemoKXP
+                                     AddHandler Main.Shown, Sub() oShown.Set()
+                                     Application.Run(Main)
+                                 End Sub)
+        m_oUiThread.SetApartmentState(ApartmentState.STA)
+        m_oUiThread.Start()
+        Assert.True(oShown.WaitOne(20000), "the main window did not open")
+    End Sub
+
+    Public Function OnUi(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(Main.Invoke(f), T)
+    End Function
+
+    Public Sub OnUi(ByVal a As Action)
+        Main.Invoke(a)
+    End Sub
+
+    ''' <summary>
+    ''' Waits, letting the UI thread run, until f (run on the UI thread) is True.
+    ''' </summary>
+    Public Sub WaitUntil(ByVal f As Func(Of Boolean), Optional ByVal iTimeout_ms As Integer = 15000, Optional ByVal sWhat As String = "")
+        Dim dtEnd As DateTime = DateTime.Now.AddMilliseconds(iTimeout_ms)
+        Do Until OnUi(f)
+            If DateTime.Now > dtEnd Then Throw New Xunit.Sdk.XunitException("timed out waiting " & sWhat & "; messages: " & OnUi(Function() Main.txtMessages.Text))
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Types the stand-in's address and ports, opens the UDP port and waits for the scan to list
+    ''' iNodes nodes; ends the scan then.
+    ''' </summary>
+    Public Sub OpenAndScan(ByVal iNodes As Integer)
+        OnUi(Sub()
+                 Main.txtRemoteIP.Text = "127.0.0.1"
+                 Main.txtLocalPort.Text = CStr(Node.iPort + 1)
+                 Main.txtRemotePort.Text = CStr(Node.iPort)
+                 Main.cmdOpenUDP.PerformClick()
+             End Sub)
+        WaitUntil(Function() Main.lstNodes.Items.Count >= iNodes, 15000, "for the nodes")
+        Main.m_oGalleVex.StopFastScan()
+        WaitUntil(Function() Main.m_bAnsFastScan, 15000, "for the scan")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            OnUi(Sub() Main.Close())
+            m_oUiThread.Join(10000)
+        Finally
+            Node.Dispose()
+        End Try
+    End Sub
+
+End Class
