@@ -1,27 +1,38 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The program DemoKXP as its users start it: its main window (the default instance) on a UI
-''' thread of its own, with the stand-in node running. OnUi runs code on that thread.
+''' The program DemoKXP as its users start it: its main window (the default instance) on the UI
+''' thread, with the stand-in node running. OnUi runs code on that thread.
 ''' </summary>
 Public Class DemoHarness
     Implements IDisposable
 
     Public ReadOnly Node As StandInNode
     Public Main As DemoKXP.frmDemoKXP
-    Private ReadOnly m_oUiThread As Thread
+
+    ' One UI thread for every test: Mono's X11 driver does not take a second one.
+    Private Shared s_oUi As Control
 
     Public Sub New(ByVal sNodes As String)
         Node = New StandInNode(sNodes)
-        Dim oShown As New ManualResetEvent(False)
-        m_oUiThread = New Thread(Sub()
-                                     Main = DemoKXP.My.MyProject.Forms.frmDemoKXP
-                                     AddHandler Main.Shown, Sub() oShown.Set()
-                                     Application.Run(Main)
-                                 End Sub)
-        m_oUiThread.SetApartmentState(ApartmentState.STA)
-        m_oUiThread.Start()
-        Assert.True(oShown.WaitOne(20000), "the main window did not open")
+        SyncLock GetType(DemoHarness)
+            If s_oUi Is Nothing Then
+                Dim oReady As New ManualResetEvent(False)
+                Dim oThread As New Thread(Sub()
+                                              s_oUi = New Control()
+                                              s_oUi.CreateControl()
+                                              oReady.Set()
+                                              Application.Run()
+                                          End Sub) With {.IsBackground = True}
+                oThread.SetApartmentState(ApartmentState.STA)
+                oThread.Start()
+                oReady.WaitOne()
+            End If
+        End SyncLock
+        s_oUi.Invoke(New Action(Sub()
+                                    Main = DemoKXP.My.MyProject.Forms.frmDemoKXP
+                                    Main.Show()
+                                End Sub))
     End Sub
 
     Public Function OnUi(Of T)(ByVal f As Func(Of T)) As T
@@ -61,8 +72,12 @@ Public Class DemoHarness
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            OnUi(Sub() Main.Close())
-            m_oUiThread.Join(10000)
+            OnUi(Sub()
+                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot Main).ToList()
+                         f.Close()
+                     Next
+                     Main.Close()
+                 End Sub)
         Finally
             Node.Dispose()
         End Try
