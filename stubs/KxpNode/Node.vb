@@ -1,7 +1,7 @@
 ' STAND-IN (part of KxpNode): the state of one played node and its answers to GalleVex's
 ' instructions. Answers are hex text: the opcode Or &H80 first, then what the decoder in
 ' 002_GalleVex/src/GalleVex.11.vb reads.
-Public Class Node
+Partial Public Class Node
 
     Public uiAddress As UInteger
     Public ucKnetId As Byte
@@ -124,6 +124,14 @@ Public Class Node
                 Return sAns
             Case 16     ' MyHardware loopback: "00" + data comes back
                 Return sAns & sArg
+            Case 12 To 15
+                Return sFlash(ucOpcode, sArg)
+            Case Else
+                If ucOpcode >= 17 AndAlso sArg.Length >= 2 Then
+                    Dim sAnswer As String = sApplication(ucOpcode, sArg.Substring(0, 2), sArg.Substring(2))
+                    If sAnswer Is Nothing Then Return ""
+                    Return sAns & sArg.Substring(0, 2) & sAnswer
+                End If
         End Select
         Return sAns & "FF"
     End Function
@@ -143,7 +151,7 @@ Public Class Node
         Select Case sCommand
             Case "off" : m_bOff = True
             Case "on" : m_bOff = False
-            Case Else : Return "unknown command: " & sCommand
+            Case Else : Return sEventCommand(sCommand, sArgs.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries), sFrame)
         End Select
         Return "ok"
     End Function
