@@ -89,6 +89,10 @@ Partial Public Class Node
             Case 1      ' HotReset: no answer
                 Reset()
                 Return ""
+            Case 3      ' ChangeMyAddress: Hex4 new address; no answer, the node restarts there
+                uiAddress = CUInt("&H" & sArg.Substring(0, 4))
+                Reset()
+                Return ""
             Case 2      ' GetFwVersion
                 Return sAns & sFwVersion(sArg)
             Case 4      ' WriteCFG: eeprom, Hex4 index, value
