@@ -86,7 +86,8 @@ Partial Public Class Node
         Select Case ucOpcode
             Case 0      ' TestNodeLink
                 Return sAns
-            Case 1      ' HotReset: no answer
+            Case 1      ' HotReset: no answer; "00" to "03" also set the boot mode
+                If sArg <> "FF" Then SetBootMode(CByte("&H" & sArg))
                 Reset()
                 Return ""
             Case 3      ' ChangeMyAddress: Hex4 new address; no answer, the node restarts there
@@ -138,14 +139,6 @@ Partial Public Class Node
                 End If
         End Select
         Return sAns & "FF"
-    End Function
-
-    ''' <summary>
-    ''' GetFwVersion with a flash number and N: flash#, N, the three version bytes, boot index.
-    ''' </summary>
-    Private Function sFwVersion(ByVal sArg As String) As String
-        Dim ucFlash As Byte = CByte("&H" & sArg.Substring(0, 2))
-        Return sArg.Substring(0, 4) & H2(1) & H2(ucFlash) & H2(0) & H2(0)
     End Function
 
     ''' <summary>

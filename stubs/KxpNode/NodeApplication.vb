@@ -311,9 +311,4 @@ Partial Public Class Node
         Return "ok"
     End Function
 
-    ''' <summary>Firmware update instructions 12 to 15 (Node.Flash.vb).</summary>
-    Private Function sFlash(ByVal ucOpcode As Byte, ByVal sArg As String) As String
-        Return H2(ucOpcode Or &H80) & "FF"
-    End Function
-
 End Class
