@@ -26,7 +26,7 @@ Public Class CfgFlashTests
         Using h As New DemoHarness("1:172:0000000001")
             h.OpenAndScan(1)
             Assert.Equal(0, CInt(h.Main.m_oGalleVex.WriteCFG(1UI, 3, 10, &H3C)))   ' parameter 10 of page 3 is box 11
-            Thread.Sleep(500)
+            h.WaitUntil(Function() h.Main.m_bAnsWriteCFG, 5000, "for the write")
             Dim f As DemoKXP.frmCfgFlash = OpenCfg(h)
             Assert.Equal(3, h.OnUi(Function() f.TabControl1.TabCount))
             Assert.Equal("&H01", h.OnUi(Function() Box(f, 2).Text))
@@ -58,11 +58,7 @@ Public Class CfgFlashTests
 
             h.Node.Type("1 off")                                       ' the node confirms no more
             h.OnUi(Sub() Box(f, 6).Text = "&H11")
-            h.Main.BeginInvoke(New Action(Sub() SetButton(f, 6).PerformClick()))
-            h.WaitUntil(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType().Name.Contains("MessageBox")), 10000, "for the error box")
-            Dim oBox As Form = h.OnUi(Function() Application.OpenForms.Cast(Of Form)().First(Function(x) x.GetType().Name.Contains("MessageBox")))
-            Assert.Equal("El nodo no ha confirmado la escritura del parámetro.", CStr(oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox)))
-            h.OnUi(Sub() oBox.Close())
+            Assert.Equal("El nodo no ha confirmado la escritura del parámetro.", h.ClickAndCloseBox(SetButton(f, 6)))
             Assert.Equal(Drawing.Color.Red, h.OnUi(Function() Box(f, 6).ForeColor))
         End Using
     End Sub
@@ -95,7 +91,7 @@ Public Class CfgFlashTests
                        d.selDHCP_Active.Checked = True
                        d.Close()
                    End Sub)
-            h.WaitUntil(Function() Not Application.OpenForms.OfType(Of DemoKXP.frmCfgIP)().Any(), 10000, "for frmCfgIP to close")
+            h.WaitUntil(Function() Box(f, 22).Text = "&H01", 10000, "for the dialog's values")    ' the last one written back
             Dim aBoxes As String() = h.OnUi(Function() Enumerable.Range(2, 21).Where(Function(b) b < 18 Or b > 19).Select(Function(b) Box(f, b).Text).ToArray())
             Assert.Equal({"&HC0", "&HA8", "&H05", "&H14", "&HC0", "&HA8", "&H05", "&H01", "&HFF", "&HFF", "&H00", "&H00",
                           "&H0A", "&H01", "&H02", "&H03", "&H1F", "&H90", "&H01"}, aBoxes)

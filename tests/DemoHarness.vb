@@ -55,6 +55,18 @@ Public Class DemoHarness
     End Sub
 
     ''' <summary>
+    ''' Clicks a button whose handler may show a message box, closes the box, and returns its text.
+    ''' </summary>
+    Public Function ClickAndCloseBox(ByVal b As Button) As String
+        Main.BeginInvoke(New Action(Sub() b.PerformClick()))
+        WaitUntil(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType().Name.Contains("MessageBox")), 10000, "for a message box")
+        Dim oBox As Form = OnUi(Function() Application.OpenForms.Cast(Of Form)().First(Function(x) x.GetType().Name.Contains("MessageBox")))
+        Dim sText As String = CStr(oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox))
+        OnUi(Sub() oBox.Close())
+        Return sText
+    End Function
+
+    ''' <summary>
     ''' Types the stand-in's address and ports, opens the UDP port and waits for the scan to list
     ''' iNodes nodes; ends the scan then.
     ''' </summary>

@@ -10,18 +10,6 @@ Public Class NSearchTests
         Return h.OnUi(Function() Application.OpenForms.OfType(Of DemoKXP.frmNSearch)().First())
     End Function
 
-    ''' <summary>
-    ''' Clicks a button whose handler may show a message box, closes the box, and returns its text.
-    ''' </summary>
-    Private Shared Function ClickAndCloseBox(ByVal h As DemoHarness, ByVal b As Button) As String
-        h.Main.BeginInvoke(New Action(Sub() b.PerformClick()))
-        h.WaitUntil(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType().Name.Contains("MessageBox")), 10000, "for a message box")
-        Dim oBox As Form = h.OnUi(Function() Application.OpenForms.Cast(Of Form)().First(Function(x) x.GetType().Name.Contains("MessageBox")))
-        Dim sText As String = CStr(oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox))
-        h.OnUi(Sub() oBox.Close())
-        Return sText
-    End Function
-
     Private Shared Sub Identify(ByVal h As DemoHarness, ByVal f As DemoKXP.frmNSearch, ByVal sFinger As String, ByVal sExpected As String)
         h.OnUi(Sub() f.txtResult.Text = "")
         h.Node.Type("1 finger " & sFinger)
@@ -49,7 +37,7 @@ Public Class NSearchTests
                 Assert.Equal(808, f.m_sHuellaBio2.Length)
                 Assert.Equal({CStr(f.m_uiHuellaQ1), CStr(f.m_uiHuellaQ2)}, h.OnUi(Function() {f.txtQuality1.Text, f.txtQuality2.Text}))
                 h.OnUi(Sub() f.txtUserId.Text = "000" & iUser)
-                Assert.Equal("User added to nSearch DB with sucess!!", ClickAndCloseBox(h, f.cmdAddBio))
+                Assert.Equal("User added to nSearch DB with sucess!!", h.ClickAndCloseBox(f.cmdAddBio))
                 h.WaitUntil(Function() f.txtUserNum.Text.Trim() = CStr(iUser), 5000, "for the count")
             Next
             h.OnUi(Sub() f.tabNSearch.SelectedIndex = 1)
@@ -75,8 +63,8 @@ Public Class NSearchTests
                 h.OnUi(Sub() f.cmdHamsterGetTemplate.PerformClick())
                 Assert.Matches("^[1-5]-[1-5]$", h.OnUi(Function() f.txtHamsterQuality.Text))
                 h.OnUi(Sub() f.txtUserId.Text = "0007")
-                Assert.Equal("User added to nSearch Data Base!", ClickAndCloseBox(h, f.cmdHamsterAddUser))
-                Assert.Equal("1", h.OnUi(Function() f.txtUserNum.Text.Trim()))
+                Assert.Equal("User added to nSearch Data Base!", h.ClickAndCloseBox(f.cmdHamsterAddUser))
+                h.WaitUntil(Function() f.txtUserNum.Text.Trim() = "1", 5000, "for the count")
                 h.OnUi(Sub()
                            f.tabNSearch.SelectedIndex = 1
                            f.cmdHamsterIdentify.PerformClick()
