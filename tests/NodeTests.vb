@@ -19,6 +19,8 @@ Public Class NodeTests
     Public Sub SilentNode_IsDisconnected()
         Using h As New NodeHarness("1:160:0000000001")
             h.Type("1 off")
+            Assert.Equal(0, CInt(h.GV.HotReset(1UI)))                       ' full protocol: never acknowledged
+            Assert.Equal(CByte(3), h.WaitFor("InstructionCancelled", 5000)(5))
             Assert.Equal(0, CInt(h.GV.TestNodeLink(1UI)))
             Assert.Equal(1UI, h.WaitFor("NodeDisconnected", 20000)(1))
             Assert.Equal({"InstructionCancelled", 1UI, CByte(0), CByte(160), "0018240000000001", CByte(1)}, h.WaitFor("InstructionCancelled", 1))
@@ -68,8 +70,9 @@ Public Class NodeTests
             Assert.Equal({"AnsGetFwVersion", 1UI, "0018240000000001", CByte(2), CByte(0)}, h.WaitFor("AnsGetFwVersion").Take(5))
             Assert.Equal(0, CInt(h.GV.GetKosInfo(1UI, 1)))
             Assert.Contains("-BaseTime [ms]: 10", CStr(h.WaitFor("AnsGetKosInfo")(4)))
-            Assert.Equal(0, CInt(h.GV.LoopBack(1UI, "Hello")))
-            Assert.Equal("Hello", h.WaitFor("AnsMyHardwareLoopBack")(3))
+            Dim sLong As String = String.Concat(Enumerable.Range(0, 600).Select(Function(i) Chr(65 + i Mod 26)))   ' two packets each way
+            Assert.Equal(0, CInt(h.GV.LoopBack(1UI, sLong)))
+            Assert.Equal(sLong, h.WaitFor("AnsMyHardwareLoopBack")(3))
             Assert.Equal(0, CInt(h.GV.GetNodeInUseIpAddress(1UI, sIp)))
             Assert.StartsWith("127.", sIp)
             Assert.Equal(0, CInt(h.GV.HotReset(1UI)))
