@@ -34,7 +34,6 @@ Namespace Global.KOSCommon
         Public Const KXP_RETRY_ms As Integer = 300
         Public Const KXP_RETRIES As Integer = 4
         Public Const KXP_ERR_NOACK As Byte = 3
-        Public Const KXP_ERR_SEND As Byte = 4
 
         Public Event Log(ByVal sInfo As String)
         Public Event AnsNetwork_Ok(ByVal uiAddressFrom As UInteger, ByVal ucRange As Byte, ByVal ucKNET_Id As Byte, ByVal sEUI64_Last40b As String, ByVal uiTime As UInteger)
