@@ -90,6 +90,7 @@ Public Class ApplicationTests
         Using h As New NodeHarness(NODES)
             h.Type("1 ttl 12 ABCDEF")
             Assert.Equal("ABCDEF", h.WaitFor("OnTtlTrack")(5))
+            Assert.Equal({CByte(0), CByte(0), ""}, Ask(h, h.GV.RdTrackGet(3UI, 1), "AnsRdTrackGet"))     ' no track yet
             h.Type("3 rd 01 23 998877")
             Assert.Equal({CByte(2), CByte(3), "998877"}, h.WaitFor("OnRdTrack").Skip(3))
             Assert.Equal({CByte(2), CByte(3), "998877"}, Ask(h, h.GV.RdTrackGet(3UI, 1), "AnsRdTrackGet"))

@@ -54,10 +54,11 @@ Partial Public Class Node
 
     ''' <summary>
     ''' Factory value of a configuration parameter (eeprom 1, parameters 1 to 9, hold the minimum
-    ''' firmware versions the node accepts: 1.00.00 for each of F1 to F3).
+    ''' firmware versions the node accepts, major then minor: B2, B2lib, A3lib and B3 01.00, and
+    ''' B4user major 01).
     ''' </summary>
     Private Shared Function ucFactory(ByVal ucEeprom As Byte, ByVal iIdx As Integer) As Byte
-        If ucEeprom = 1 AndAlso (iIdx = 1 OrElse iIdx = 4 OrElse iIdx = 7) Then Return 1
+        If ucEeprom = 1 AndAlso (iIdx = 1 OrElse iIdx = 3 OrElse iIdx = 5 OrElse iIdx = 7 OrElse iIdx = 9) Then Return 1
         Return 0
     End Function
 

@@ -6,24 +6,19 @@ Partial Public Class Node
     Private Const LEDS As Integer = 4, RELAYS As Integer = 2, BUZZERS As Integer = 1
     Private Const DEFAULT_KEY As String = "FFFFFFFFFFFF"
 
-    Private ReadOnly m_dOutputs As New Dictionary(Of String, String)  ' "led n" / "relay n" -> last state
     Private m_ucDin As Byte
     Private m_dtClockSet As DateTime = DateTime.Now
     Private m_dtClockAt As DateTime = DateTime.Now
-    Private m_sDisplay As String = ""
-    Private m_ucBacklight As Byte
     ' Mifare 1K card: 64 blocks of 16 bytes; the trailer of each sector (block 3 of 4) holds its keys.
     Private m_bCardIn As Boolean = True
     Private m_bCardHalted As Boolean
     Private ReadOnly m_aBlocks As Byte()() = Enumerable.Range(0, 64).Select(Function(b) If(b Mod 4 = 3, Trailer(DEFAULT_KEY, DEFAULT_KEY), New Byte(15) {})).ToArray()
     Private m_iLoggedSector As Integer = -1
     Private m_ucSecurityLevel As Byte
-    Private ReadOnly m_dReaderKeys As New Dictionary(Of Byte, String)
     Private ReadOnly m_dRdTracks As New Dictionary(Of Byte, String)
     ' Fingerprint module: the finger on its sensor (-1 none) and its users (identity, template).
     Private m_iFinger As Integer = 1
     Private ReadOnly m_lFimUsers As New List(Of KeyValuePair(Of String, String))
-    Private m_bFimMaster As Boolean
     ' Offline controller: its users and its log.
     Private ReadOnly m_lOfflineUsers As New List(Of UInteger)
     Private ReadOnly m_lLog As New List(Of String)
@@ -87,20 +82,12 @@ Partial Public Class Node
                 Dim t As DateTime = m_dtClockSet + (DateTime.Now - m_dtClockAt)
                 Return HexOf({CByte(t.Year - 2000), CByte(t.Month), CByte(t.Day), CByte(t.Hour), CByte(t.Minute), CByte(t.Second), CByte(t.DayOfWeek)})
             Case 19     ' display: 1 clear, 2 write (backlight time, then 00/01 + line text), 3 backlight
-                Select Case ucSub
-                    Case 1 : m_sDisplay = ""
-                    Case 2 : m_sDisplay = sArg.Substring(2)
-                    Case 3
-                        m_ucBacklight = Convert.ToByte(sArg, 16)
-                        Return sArg & "00"
-                End Select
-                Return "00"
+                Return If(ucSub = 3, sArg & "00", "00")
             Case 20 : Return sMifare(ucSub, sArg)
             Case 23 : Return sFim(ucSub, sArg)
             Case 24     ' RD track of reader n: input and track nibbles, then the raw track
-                Dim sTrack As String = "00"
-                m_dRdTracks.TryGetValue(Convert.ToByte(sArg.Substring(0, 2), 16), sTrack)
-                Return sTrack
+                Dim sTrack As String = Nothing
+                Return If(m_dRdTracks.TryGetValue(Convert.ToByte(sArg.Substring(0, 2), 16), sTrack), sTrack, "00")
             Case 25 : Return sArg.Substring(0, 2) & "00"     ' UART send: uart#, status
             Case 27 : Return If(ucSub = 2, sArg, Nothing)     ' open channel: 2 answers with the frame, 3 none
             Case 29 : Return sOffline(ucSub, sArg)
@@ -114,7 +101,6 @@ Partial Public Class Node
         Dim sKind As String = If(ucSub = 1 OrElse ucSub = 5, "led", If(ucSub = 2, "buzzer", "relay"))
         Dim iCount As Integer = If(sKind = "led", LEDS, If(sKind = "relay", RELAYS, BUZZERS))
         If iNum >= iCount Then Return sArg & "01"      ' no such output
-        m_dOutputs(sKind & " " & iNum) = sArg.Substring(2)
         Return sArg & "00"
     End Function
 
@@ -189,11 +175,8 @@ Partial Public Class Node
             Case 1 : Return H2(m_ucSecurityLevel)
             Case 2      ' security level write: level, key number, key -> status, level
                 m_ucSecurityLevel = Convert.ToByte(sArg.Substring(0, 2), 16)
-                m_dReaderKeys(Convert.ToByte(sArg.Substring(2, 2), 16)) = sArg.Substring(4)
                 Return "00" & H2(m_ucSecurityLevel)
-            Case 3      ' key write: key number, key
-                m_dReaderKeys(Convert.ToByte(sArg.Substring(0, 2), 16)) = sArg.Substring(2)
-                Return "00"
+            Case 3 : Return "00"     ' key write: key number, key
         End Select
         Return "FF"
     End Function
@@ -221,8 +204,6 @@ Partial Public Class Node
                 Dim sIdent As String = sAscii(sData.Substring(0, Math.Min(20, sData.Length)))
                 uiP2 = CUInt(m_lFimUsers.RemoveAll(Function(u) u.Key = sIdent))
                 uiP1 = If(uiP2 = 0, 1UI, 0UI)
-            Case &H2F : m_bFimMaster = True
-            Case &H26 : m_bFimMaster = False
             Case &H35       ' add user: identity at 10, template sizes at 96 and 100, templates from 136
                 If sData.Length < 136 Then
                     uiP1 = 1

@@ -10,11 +10,12 @@ Namespace NITGEN.SDK.NBioBSP
 
         Public Class [Error]
             Public Const NONE As UInteger = 0
-            Public Const INVALID_HANDLE As UInteger = 1
-            Public Const INVALID_POINTER As UInteger = 2
-            Public Const CAPTURE_TIMEOUT As UInteger = &H201
-            Public Const FILE_ERROR As UInteger = &H501
-            Public Const USER_NOT_FOUND As UInteger = &H502
+            ' The stand-in's own failures (the program tells them apart only by their description).
+            Friend Const INVALID_HANDLE As UInteger = 1
+            Friend Const INVALID_POINTER As UInteger = 2
+            Friend Const CAPTURE_TIMEOUT As UInteger = &H201
+            Friend Const FILE_ERROR As UInteger = &H501
+            Friend Const USER_NOT_FOUND As UInteger = &H502
 
             Public Shared Function GetErrorDescription(ByVal uiError As UInteger) As String
                 Select Case uiError
@@ -43,7 +44,6 @@ Namespace NITGEN.SDK.NBioBSP
                 MINCONV_K3W = 7
             End Enum
             Public Enum DEVICE_ID As Short
-                NONE = 0
                 AUTO = 255
             End Enum
             Public Enum INPUT_FIR_FORM
@@ -73,8 +73,6 @@ Namespace NITGEN.SDK.NBioBSP
             Public Class WINDOW_OPTION
             End Class
             Public Class VERSION
-                Public Major As UShort
-                Public Minor As UShort
             End Class
         End Class
 
@@ -158,7 +156,7 @@ Namespace NITGEN.SDK.NBioBSP
         End Function
 
         Public Function GetVersion(ByRef oVersion As Type.VERSION) As UInteger
-            oVersion = New Type.VERSION With {.Major = 1, .Minor = 0}
+            oVersion = New Type.VERSION
             Return [Error].NONE
         End Function
 
@@ -174,8 +172,6 @@ Namespace NITGEN.SDK.NBioBSP
 
             Public Class FP_INFO
                 Public ID As UInteger
-                Public FingerID As Byte
-                Public SampleNumber As Byte
             End Class
 
             Private ReadOnly m_lUsers As New List(Of KeyValuePair(Of UInteger, Type.HFIR))
@@ -191,7 +187,7 @@ Namespace NITGEN.SDK.NBioBSP
             Public Function AddFIR(ByVal oFIR As Type.HFIR, ByVal uiUserID As UInteger, ByRef aInfo As FP_INFO()) As UInteger
                 If oFIR Is Nothing OrElse oFIR.Samples.Count = 0 Then Return [Error].INVALID_HANDLE
                 m_lUsers.Add(New KeyValuePair(Of UInteger, Type.HFIR)(uiUserID, oFIR))
-                aInfo = oFIR.Samples.Select(Function(a, i) New FP_INFO With {.ID = uiUserID, .FingerID = CByte(oFIR.FingerID), .SampleNumber = CByte(i)}).ToArray()
+                aInfo = oFIR.Samples.Select(Function(a) New FP_INFO With {.ID = uiUserID}).ToArray()
                 Return [Error].NONE
             End Function
 
@@ -227,7 +223,7 @@ Namespace NITGEN.SDK.NBioBSP
                             Dim d As Double = dSimilarity(aStored, aSample)
                             If d >= dNeeded AndAlso d > dBest Then
                                 dBest = d
-                                oInfo = New FP_INFO With {.ID = u.Key, .FingerID = CByte(u.Value.FingerID)}
+                                oInfo = New FP_INFO With {.ID = u.Key}
                             End If
                         Next
                     Next
