@@ -13,6 +13,15 @@ Public Class PortTests
     End Sub
 
     <Fact>
+    Public Sub ClosePort_AfterTraffic_RaisesNoJunkData()
+        Using h As New NodeHarness("1:172:0000000001")
+            h.GV.SetLogEventEnabled(True)
+            Assert.Equal(0, CInt(h.GV.ClosePort()))
+            Assert.Throws(Of Xunit.Sdk.XunitException)(Function() h.WaitFor("Log", 2000, Function(e) CStr(e(1)).Contains("malformed")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OpenPortCom_PortThatDoesNotExist_GivesSerialComOpenError()
         Using oGV As New GalleVex.GalleVex
             Assert.Equal(&HFD, CInt(oGV.OpenPortCom(250UI, 19200UI)))

@@ -9,12 +9,6 @@ Partial Public Class GalleVex
 
 #Region "Constants for Data Sizes"
 
-    ''' <summary>
-    ''' Evaluates to 23 (19 + 1 + 3). Every FIM command passes this value where the display commands
-    ''' pass 19 and the card commands pass 20, so changing
-    ''' MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start also changes what the FIM commands send.
-    ''' </summary>
-
 #End Region
 
 #Region "Display TFT CalcArg functions"

@@ -4,18 +4,6 @@ Partial Public Class GalleVex
     Implements IDisposable
 
     'Comparar con GALLEVEX.H del firmware
-    ''' <summary>
-    ''' Also the top index of the address tables in bGetLowestFreeAddress and
-    ''' bGetHighestUsedAddress. Usable addresses are therefore 1 to 1022.
-    ''' </summary>
-    ''' <summary>
-    ''' Also used as the last index of m_NodeArray in every node loop. Changing it changes how many
-    ''' slots are scanned, not just a message type.
-    ''' </summary>
-
-    ''' <summary>
-    ''' Same value as MSG_QUEUE_TYPE_AnsReadCFG (1022). Fast scans use it as the upper address.
-    ''' </summary>
 
 
     'SCAN

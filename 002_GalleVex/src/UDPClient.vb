@@ -222,7 +222,10 @@ Friend Class UDPClient
             ' The upper bound is 1050, so the buffer holds 1051 bytes, and a new buffer is
             ' allocated for each datagram.
             ReDim aByte(m_iMaxLonDatagrama)
+            ' A failed receive (the socket closed by Disconnect) raises no data.
+            Err.Clear()
             iRead = m_oSocket.ReceiveFrom(aByte, sourceEndpoint)
+            If Err.Number <> 0 Then Continue While
 
 
             Dim sEndpoint As String = sourceEndpoint.ToString()
