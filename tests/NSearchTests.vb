@@ -110,6 +110,8 @@ Public Class NSearchTests
         Assert.Equal(1S, oNSDK.NSDK_GetNumDB())
         Assert.Equal(1, CInt(oNSDK.NDSK_FIM2NSearchFP(Template(13, 300), "", oFIR)))      ' wrong length
         Assert.Equal(1, CInt(oNSDK.NDSK_FIM2NSearchFP(Template(13), Template(13, 400), oFIR)))   ' lengths differ
+        Assert.Equal(0, CInt(oNSDK.NSDK_AddBio(13S, Template(13, 300), "")))      ' not added: the form shows no success
+        Assert.Equal(1S, oNSDK.NSDK_GetNumDB())
         IO.File.Delete(sFile)
     End Sub
 

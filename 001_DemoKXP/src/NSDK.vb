@@ -319,6 +319,7 @@ Public Class NSDK
         If (ret <> 0) Then
             m_BioAPI.CloseDevice(255)
             MessageBox.Show(NBioAPI.Error.GetErrorDescription(ret) & " [" & ret.ToString() & "]", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            NDSK_GetHuella = 1
         ElseIf (ret = 0) Then
             m_BioAPI.CloseDevice(255)
 
@@ -391,6 +392,7 @@ Public Class NSDK
 
             m_BioAPI.CloseDevice(NBioAPI.Type.DEVICE_ID.AUTO)
         Else
+            m_BioAPI.CloseDevice(NBioAPI.Type.DEVICE_ID.AUTO)
             MsgBox(NBioAPI.Error.GetErrorDescription(ret).ToString, MsgBoxStyle.Critical, "Error")
             Exit Sub
         End If
@@ -460,7 +462,7 @@ Public Class NSDK
         Dim sUserFIR As NBioAPI.Type.HFIR = Nothing
         Dim sUserFIR2 As NBioAPI.Type.HFIR = Nothing
 
-        NSDK_AddBio = 1
+        NSDK_AddBio = 0
 
         If NDSK_FIM2NSearchFP(sHuellaBio1, sHuellaBio2, sUserFIR) = 0 Then
             NSDK_AddBio = 0
@@ -509,6 +511,7 @@ Public Class NSDK
         If (ret <> 0) Then
             m_BioAPI.CloseDevice(255)
             MessageBox.Show(NBioAPI.Error.GetErrorDescription(ret) & " [" & ret.ToString() & "]", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            NDSK_GetHuellaHV = 1
         ElseIf (ret = 0) Then
             m_BioAPI.CloseDevice(255)
 
