@@ -56,6 +56,10 @@ Public Class CfgFlashTests
             Assert.Equal(0, CInt(h.Main.m_oGalleVex.ReadCFG(1UI, 1, 4, 1)))
             h.WaitUntil(Function() h.Main.m_bAnsReadCFG AndAlso h.Main.m_sAnsRead = "7B", 5000, "for the parameter")
 
+            h.OnUi(Sub() Box(f, 7).Text = "300")                      ' no byte: refused, the buttons stay on
+            Assert.ThrowsAny(Of Exception)(Sub() h.OnUi(Sub() SetButton(f, 7).PerformClick()))
+            Assert.True(h.OnUi(Function() SetButton(f, 6).Enabled))
+
             h.Node.Type("1 off")                                       ' the node confirms no more
             h.OnUi(Sub() Box(f, 6).Text = "&H11")
             Assert.Equal("El nodo no ha confirmado la escritura del parámetro.", h.ClickAndCloseBox(SetButton(f, 6)))

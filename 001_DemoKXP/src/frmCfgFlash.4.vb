@@ -54,6 +54,7 @@ Partial Public Class frmCfgFlash
         ' The flags value is copied as returned, without the &H prefix, so Val later reads it as
         ' decimal.
         eParCfg_22.Text = sNumber
+        frmCfgIP.Dispose()
 
     End Sub
     '------------------------------------------------------------------------------
@@ -597,14 +598,15 @@ Partial Public Class frmCfgFlash
         Dim ucNewValue As Byte
 
 
-        SetEnButtons(False)
-        ucNumMem = TabControl1.SelectedIndex + 1
-        ' Boxes are numbered from 1 and device parameters from 0, so box 1 writes parameter 0.
-        ucNumParam = ucNumBox - 1
         ' Val accepts the "&Hxx" form shown in the boxes, so "&H1F" gives 31. Because Option
         ' Strict is off, the Double is converted implicitly to Byte, and a value outside 0-255
         ' raises an OverflowException at this line.
         ucNewValue = Val(GetParEditBox(ucNumBox).Text)
+
+        SetEnButtons(False)
+        ucNumMem = TabControl1.SelectedIndex + 1
+        ' Boxes are numbered from 1 and device parameters from 0, so box 1 writes parameter 0.
+        ucNumParam = ucNumBox - 1
 
         m_iTimeOut = 20
         ' Both echo fields and the flag are reset before the request, as the check after the wait
