@@ -45,6 +45,7 @@ Public Class frmCfgIP
         m_oTimer.Enabled = True
         m_iTimeOut = 0
         'Creamos el toolTip.
+        If m_oToolTip IsNot Nothing Then m_oToolTip.Dispose()
         m_oToolTip = New ToolTip()
         ' Tips stay up for 32 seconds and appear after 10 ms.
         m_oToolTip.AutoPopDelay = 32000
@@ -60,6 +61,7 @@ Public Class frmCfgIP
    Private Sub frmCfgIP_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
       'Desasignamos el contol tooltip
+      If m_oToolTip IsNot Nothing Then m_oToolTip.Dispose()
       m_oToolTip = Nothing
 
    End Sub
