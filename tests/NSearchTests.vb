@@ -4,7 +4,19 @@ Imports System.Windows.Forms
 ' module, the stand-in node.
 Public Class NSearchTests
 
-    Private Shared Function OpenNSearch(ByVal h As DemoHarness) As DemoKXP.frmNSearch
+    ''' <summary>
+    ''' Puts or removes the files by which the window finds the SDK installed: C:\Windows\System32,
+    ''' which MONO_IOMAP=all maps into the working folder.
+    ''' </summary>
+    Private Shared Sub MarkSdkInstalled(ByVal bInstalled As Boolean)
+        IO.Directory.CreateDirectory("C:/Windows/System32")
+        For Each sDll As String In {"NBioBSP.dll", "NSearch.dll"}
+            If bInstalled Then IO.File.WriteAllBytes("C:/Windows/System32/" & sDll, {}) Else IO.File.Delete("C:/Windows/System32/" & sDll)
+        Next
+    End Sub
+
+    Private Shared Function OpenNSearch(ByVal h As DemoHarness, Optional ByVal bSdkInstalled As Boolean = True) As DemoKXP.frmNSearch
+        MarkSdkInstalled(bSdkInstalled)
         h.OnUi(Sub() h.Main.cmdNSearch.PerformClick())
         h.WaitUntil(Function() Application.OpenForms.OfType(Of DemoKXP.frmNSearch)().Any(), 15000, "for frmNSearch")
         Return h.OnUi(Function() Application.OpenForms.OfType(Of DemoKXP.frmNSearch)().First())
@@ -82,6 +94,16 @@ Public Class NSearchTests
             Finally
                 Environment.SetEnvironmentVariable("NBIOBSP_FINGER", Nothing)
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoSdk_LeavesEveryButtonOff()
+        Using h As New DemoHarness("1:172:0000000001")
+            h.OpenAndScan(1)
+            Dim f As DemoKXP.frmNSearch = OpenNSearch(h, False)
+            Assert.Equal("NITGEN SDK NOT INSTALLED!!", h.OnUi(Function() f.txtInfo.Text))
+            Assert.Equal({False, False}, h.OnUi(Function() {f.cmdHamsterGetTemplate.Enabled, f.cmdGetTemplate.Enabled}))
         End Using
     End Sub
 

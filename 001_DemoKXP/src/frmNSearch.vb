@@ -52,7 +52,7 @@ Partial Public Class frmNSearch
 
         IniNitgen()
         IniMis()
-        Call SetEnableButtons(True)
+        Call SetEnableButtons(m_bEnButtons)
     End Sub
 
     Private Sub frmNSearch_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -132,8 +132,8 @@ L0:
     End Sub
 
     Private Sub cmdSaveDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSaveDB.Click
-        ' Resume Next skips failing lines, so the buttons are always re-enabled at the end.
-        On Error Resume Next
+        ' Any error jumps to L0, so the buttons are always re-enabled at the end.
+        On Error GoTo L0
 
         Dim dlgFile As New SaveFileDialog()
         Dim FileName As String
@@ -156,6 +156,7 @@ L0:
             End If
         End If
 
+L0:
         Call ActInfo()
         Call SetEnableButtons(True)
     End Sub
@@ -171,7 +172,7 @@ L0:
             ' Splits a quality string longer than 19 characters into two lines. A 38-character
             ' string becomes two 19-character lines, which fits the two-line txtHamsterQuality
             ' box.
-            strTemp = Mid(strTemp, 1, Len(strTemp) / 2) & Chr(&HD) & Chr(&HA) & Mid(strTemp, (Len(strTemp) / 2) + 1)
+            strTemp = Mid(strTemp, 1, Len(strTemp) \ 2) & Chr(&HD) & Chr(&HA) & Mid(strTemp, (Len(strTemp) \ 2) + 1)
         End If
 
         txtHamsterQuality.Text = (strTemp)
