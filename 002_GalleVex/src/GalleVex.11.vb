@@ -89,12 +89,12 @@ Partial Public Class GalleVex
                 '-[   CFG_WRITE = "04"   ]-
                 If KLib.ChkHexString(sData, 8) Then
                     ' The status is the fourth byte, at chars 7-8. A nonzero status is reported
-                    ' with the same error class 1 as a malformed payload.
+                    ' with error class 2, the module status class.
                     ucErrorCode = CByte("&H" & Mid(sData, 7, 2))
                     If ucErrorCode = 0 Then
                         RaiseEvent_AnsWriteCFG(uiNodeAddress, sEUI64, CByte("&H" & Mid(sData, 1, 2)), CUInt("&H" & Mid(sData, 3, 4)))
                     Else
-                        RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 1)
+                        RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 2)
                     End If
                 Else
                     RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 1)
@@ -105,13 +105,13 @@ Partial Public Class GalleVex
 
                 '-[   CFGEEPROM_LDFACT  = "06"   ]-
                 If KLib.ChkHexString(sData, 4) Then
-                    ' The status is the second byte. A nonzero status is reported as error 1, the
-                    ' same as a malformed payload.
+                    ' The status is the second byte. A nonzero status is reported as error 2, the
+                    ' module status class.
                     ucErrorCode = CByte("&H" & Mid(sData, 3, 2))
                     If ucErrorCode = 0 Then
                         RaiseEvent_AnsLoadFactoryCFG(uiNodeAddress, sEUI64, CByte("&H" & Mid(sData, 1, 2)))
                     Else
-                        RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 1)
+                        RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 2)
                     End If
                 Else
                     RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 1)
@@ -389,7 +389,7 @@ Partial Public Class GalleVex
                         Case 3
                             'Display backlight
                             If KLib.ChkHexString(sThisData, 4) Then
-                                If CByte("&H" & Mid(sThisData, 2, 2)) = 0 Then
+                                If CByte("&H" & Mid(sThisData, 1, 2)) = 0 Then
                                     RaiseEvent_AnsDisplayBacklitSwitchOff(uiNodeAddress, sEUI64)
                                 Else
                                     RaiseEvent_AnsDisplayBacklitSwitchOn(uiNodeAddress, sEUI64)
@@ -485,6 +485,8 @@ Partial Public Class GalleVex
                                     RaiseEvent_AnsMifareBlockRead(uiNodeAddress, sEUI64, CByte("&H" & Mid(sThisData, 1, 2)), 0, Mid(sThisData, 3))
                                 ElseIf Len(sThisData) = 2 Then
                                     RaiseEvent_AnsMifareBlockRead(uiNodeAddress, sEUI64, CByte("&H" & Mid(sThisData, 1, 2)), 255, "")
+                                Else
+                                    RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, ucExtOpcode, 1)
                                 End If
                             Else
                                 RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, ucExtOpcode, 1)
