@@ -615,6 +615,7 @@ Partial Public Class GalleVex
         Dim bSectorEraseWasDone As Boolean
         Dim bSlotProgramWasDoneSucessfully As Boolean
         Dim iSectorErase_Retry_Counter As Integer
+        Dim i As Integer = 3
         Dim ucRet As Byte
 
         'Execution related parameters
@@ -673,7 +674,6 @@ Partial Public Class GalleVex
                 If ucRet <> MSG_NOERROR Then GoTo Error_Found_RaiseCancel
 
                 bSlotProgramWasDoneSucessfully = False
-                Dim i As Integer = 3
                 While Not bSlotProgramWasDoneSucessfully
                     Dim sARG As String
                     sARG = sExecution_UpdateNodeFlash_Thread_GetDataToProgram()
@@ -707,6 +707,7 @@ Partial Public Class GalleVex
                                         ' advancing makes the next pass fetch data from that
                                         ' address again.
                                         ucRet = ucExecution_UpdateNodeFlash_Thread_EraseFlash(True, ucErrCode, sErrInfo)
+                                        If ucRet <> MSG_NOERROR Then GoTo Error_Found_RaiseCancel
                                         bProgDone = True
                                     Else
                                         ucErrCode = 5
@@ -753,6 +754,7 @@ Partial Public Class GalleVex
                             ' Programming ends when the index reaches the list's Count.
                             m_UpdateFlashHandler.ucProg_ImageProgrammingSequence_SlotIdx += 1US
                             If m_UpdateFlashHandler.ucProg_ImageProgrammingSequence_SlotIdx >= m_UpdateFlashHandler.uclProg_ImageProgrammingSequence_SlotList.Count Then bProgrammingDone = True
+                            i = 3
                             bSlotProgramWasDoneSucessfully = True
                         End If
                     End If
