@@ -368,7 +368,7 @@ Partial Public Class GalleVex
     ' The parameter block is carried as one string after the start index. The reader takes it as a
     ' whole and does not split it into single parameters.
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucEepromNumber) + HEX4_Q(uiStartIdx) + STR_Q(sParameters)
-    bMSG_QUEUE_EventPutAndSignal(PROD_SCAN_UPPER_ADDRESS_MAX, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(1022UI, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsReadCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -387,7 +387,7 @@ Partial Public Class GalleVex
     ' Layout is address, EUI64, EEPROM number, parameter index. The reader takes both HEX4 fields
     ' with the same getter, so swapping them would not be detected.
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucEepromNumber) + HEX4_Q(uiParameterIdx)
-    bMSG_QUEUE_EventPutAndSignal(PROD_ADDR_BCAST_ADDRESS, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(1023UI, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsWriteCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
