@@ -6,6 +6,7 @@ Partial Public Class GalleVex
 #Region "Log"
     'Properties----------------------------------------------------------------
     'private Log Context
+    Private ReadOnly m_oLogLock As New Object()
 
     'Methods-------------------------------------------------------------------
     Private Sub LOG_Initiate()
@@ -41,7 +42,9 @@ Partial Public Class GalleVex
         ' File output is only buffered here; LOG_OnTimer writes the buffer later, so a file error
         ' never reaches the caller.
         If m_LogHandler.bLogFileEnabled Then
-            m_LogHandler.sLog = m_LogHandler.sLog & sInfo & Environment.NewLine
+            SyncLock m_oLogLock
+                m_LogHandler.sLog = m_LogHandler.sLog & sInfo & Environment.NewLine
+            End SyncLock
         End If
 
         ' The event is raised at once, on the caller's thread, which can be the worker thread or a
@@ -57,7 +60,11 @@ Partial Public Class GalleVex
     ''' </summary>
     Private Sub LOG_OnTimer()
         On Error GoTo L0
-        If m_LogHandler.bLogFileEnabled And m_LogHandler.sLog <> "" Then
+        Dim sPending As String
+        Monitor.Enter(m_oLogLock)
+        sPending = m_LogHandler.sLog
+        Monitor.Exit(m_oLogLock)
+        If m_LogHandler.bLogFileEnabled And sPending <> "" Then
             Dim sFilePath As String = My.Computer.FileSystem.CurrentDirectory & "\" & "GALLEVEXLOG.txt"
             If File.Exists(sFilePath) Then
                 Dim fiFileInfo As FileInfo = My.Computer.FileSystem.GetFileInfo(sFilePath)
@@ -72,8 +79,10 @@ Partial Public Class GalleVex
 
                 End If
             End If
-            My.Computer.FileSystem.WriteAllText(sFilePath, m_LogHandler.sLog, True)
-            m_LogHandler.sLog = ""
+            My.Computer.FileSystem.WriteAllText(sFilePath, sPending, True)
+            Monitor.Enter(m_oLogLock)
+            m_LogHandler.sLog = Mid(m_LogHandler.sLog, Len(sPending) + 1)
+            Monitor.Exit(m_oLogLock)
         End If
 L0:
     End Sub
