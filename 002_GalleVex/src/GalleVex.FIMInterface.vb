@@ -28,7 +28,8 @@ Partial Public Class GalleVex
         Dim iCharIdx As Integer
 
         ' Removing &H80 maps the answer back to the command that was sent, e.g. &H91 becomes &H11.
-        Cmd = CByte("&H" & Mid$(sFrame, 1, 2)) - &H80
+        Cmd = CByte("&H" & Mid$(sFrame, 1, 2))
+        If Cmd >= &H80 Then Cmd = Cmd - &H80 Else Cmd = &HFF
         sArgument = Mid$(sFrame, 3)
 
         ' Address and EUI64 come from the node table, not from the frame. Every event reports the
@@ -153,7 +154,7 @@ Partial Public Class GalleVex
                                 ' sPayload is reused to hold the decoded text. If the check below
                                 ' fails, the event still fires with an empty string.
                                 sPayload = ""
-                                If Len(sAuxData) >= &H2 And CDbl(2 * (Len(sAuxData) / &H2)) = Len(sAuxData) And ChkHexString(sAuxData, Len(sAuxData)) Then
+                                If Len(sAuxData) >= &H2 And (Len(sAuxData) Mod &H2) = 0 And ChkHexString(sAuxData, Len(sAuxData)) Then
                                     For iCharIdx = 1 To CInt(Len(sAuxData) / &H2)
                                         ' Each pair of hex digits becomes one character, e.g.
                                         ' "414243" gives "ABC".
