@@ -18,6 +18,7 @@ Partial Public Class frmCfgFlash
 
         m_iTimeOut = 0
 
+        If m_oToolTip IsNot Nothing Then m_oToolTip.Dispose()
         m_oToolTip = New ToolTip()
         m_oToolTip.AutoPopDelay = 32000
         m_oToolTip.InitialDelay = 10
@@ -127,6 +128,7 @@ Partial Public Class frmCfgFlash
 
     End Sub
     Private Sub frmCfgFlash_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If m_oToolTip IsNot Nothing Then m_oToolTip.Dispose()
         m_oToolTip = Nothing
     End Sub
 

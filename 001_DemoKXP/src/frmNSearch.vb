@@ -56,7 +56,7 @@ Partial Public Class frmNSearch
     End Sub
 
     Private Sub frmNSearch_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-
+        m_oToolTip.Dispose()
     End Sub
 
 
