@@ -59,14 +59,14 @@ Partial Public Class GalleVex
             Case 2
 
                 '-[   FW_INFO_GET  = "02"   ]-
-                If KLib.ChkHexString(sData, MSG_QUEUE_TYPE_NetworkScanSetLatency) Then
+                If KLib.ChkHexString(sData, 12) Then
                     ' The firmware version string keeps the three bytes as hex digit pairs joined
                     ' by dots, without any conversion, so "01", "0A", "03" give "01.0A.03". The
                     ' final byte's position comes from the constant.
                     RaiseEvent_AnsGetFwVersion(uiNodeAddress, sEUI64,
                         CByte("&H" & Mid(sData, 1, 2)), CByte("&H" & Mid(sData, 3, 2)),
                         Mid(sData, 5, 2) & "." & Mid(sData, 7, 2) & "." & Mid(sData, 9, 2),
-                        CByte("&H" & Mid(sData, MSG_QUEUE_TYPE_StopFastScan, 2)))
+                        CByte("&H" & Mid(sData, 11, 2)))
                 Else
                     RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, 0, 1)
                 End If
@@ -191,7 +191,7 @@ Partial Public Class GalleVex
 
                         Case 1
                             '-[   EXT_INOUT_LED_SET = "01" ]-
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_DoFastScan) Then
+                            If KLib.ChkHexString(sThisData, 10) Then
                                 ' The status is the fifth byte (chars 9-10) and follows four value
                                 ' bytes. The length passed to the check has to cover it, or CByte
                                 ' on an empty Mid would throw.
@@ -253,7 +253,7 @@ Partial Public Class GalleVex
                         Case 5
 
                             '-[   EXT_INOUT_LED_SWITCH = "05" ]-
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_DoFastScan) Then
+                            If KLib.ChkHexString(sThisData, 10) Then
                                 ucErrorCode = CByte("&H" & Mid(sThisData, 9, 2))
                                 If ucErrorCode = 0 Then
                                     ' The on/off outcome comes from the fourth byte (chars 7-8),
@@ -314,11 +314,11 @@ Partial Public Class GalleVex
 
                         Case 1
                             'RTC set
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod) Then
+                            If KLib.ChkHexString(sThisData, 16) Then
                                 ' The status byte position comes from a constant rather than a
                                 ' literal. It must stay inside the length checked on the line
                                 ' above.
-                                ucErrorCode = CByte("&H" & Mid(sThisData, MSG_QUEUE_TYPE_NetworkScanSetSlowScanKeepAliveFactor, 2))
+                                ucErrorCode = CByte("&H" & Mid(sThisData, 15, 2))
                                 If ucErrorCode = 0 Then
                                     RaiseEvent_AnsRtcWrite(uiNodeAddress, sEUI64)
                                 Else
@@ -331,7 +331,7 @@ Partial Public Class GalleVex
 
                         Case 2
                             'RTC get
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_NetworkScanSetSlowScanUpperAddress) Then
+                            If KLib.ChkHexString(sThisData, 14) Then
                                 ' The clock value is passed on as the raw hex string, and decoding
                                 ' it is left to the event handler.
                                 RaiseEvent_AnsRtcRead(uiNodeAddress, sEUI64, sThisData)
@@ -429,7 +429,7 @@ Partial Public Class GalleVex
                                 ' 5-6 and 7-8, and the UID from char 9 on. The upper bound of 28
                                 ' chars leaves at most 20 hex chars, which is 10 bytes, for the
                                 ' UID.
-                                If Len(sThisData) >= MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod And Len(sThisData) <= 28 Then
+                                If Len(sThisData) >= 16 And Len(sThisData) <= 28 Then
                                     RaiseEvent_AnsMifareATQA_UID_Get(uiNodeAddress, sEUI64, 0, Mid(sThisData, 1, 4), CByte("&H" & Mid(sThisData, 5, 2)), CByte("&H" & Mid(sThisData, 7, 2)), Mid(sThisData, 9))
                                 Else
                                     RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, ucExtOpcode, 1)
@@ -541,12 +541,12 @@ Partial Public Class GalleVex
                         Case 14
                             'Value read
                             If KLib.ChkHexString(sThisData, Len(sThisData)) Then
-                                If Len(sThisData) = MSG_QUEUE_TYPE_NetworkScanSetLatency Then
+                                If Len(sThisData) = 12 Then
                                     ' The value is 8 hex digits read as a two's-complement signed
                                     ' 32-bit number, so "FFFFFFFE" gives -2. The block number byte
                                     ' comes first, and a further byte follows at the position
                                     ' given by the constant.
-                                    RaiseEvent_AnsMifareValueRead(uiNodeAddress, sEUI64, CByte("&H" & Mid(sThisData, 1, 2)), 0, KLib.Hex8TwosComplementToSignedInt32(Mid(sThisData, 3, 8)), CByte("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 2)))
+                                    RaiseEvent_AnsMifareValueRead(uiNodeAddress, sEUI64, CByte("&H" & Mid(sThisData, 1, 2)), 0, KLib.Hex8TwosComplementToSignedInt32(Mid(sThisData, 3, 8)), CByte("&H" & Mid(sThisData, 11, 2)))
                                 ElseIf Len(sThisData) = 2 Then
                                     RaiseEvent_AnsMifareValueRead(uiNodeAddress, sEUI64, CByte("&H" & Mid(sThisData, 1, 2)), 255, 0, 0)
                                 Else
@@ -655,32 +655,32 @@ Partial Public Class GalleVex
                                 ElseIf Len(sThisData) >= 42 Then
                                     ucFimIdx = CByte("&H" & Mid(sThisData, 1, 2))
                                     If ucExtOpcode = 2 Then
-                                        RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
+                                        RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
                                     ElseIf ucExtOpcode = 3 Then
 
                                         'Fingerprint command code
                                         Select Case CUInt("&H" & Mid(sThisData, 3, 8))
 
                                             Case 22
-                                                RaiseEvent_AnsFimGetTemplate(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), Mid(sThisData, 43))
+                                                RaiseEvent_AnsFimGetTemplate(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), Mid(sThisData, 43))
 
                                             Case 21
-                                                RaiseEvent_AnsFimInstantMatching(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)))
+                                                RaiseEvent_AnsFimInstantMatching(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)))
 
                                             Case 35
-                                                RaiseEvent_AnsFimDeleteAllUsers(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)))
+                                                RaiseEvent_AnsFimDeleteAllUsers(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)))
 
                                             Case 34
-                                                RaiseEvent_AnsFimDeleteUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)))
+                                                RaiseEvent_AnsFimDeleteUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)))
 
                                             Case 47
-                                                RaiseEvent_AnsFimEnterMasterMode2(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)))
+                                                RaiseEvent_AnsFimEnterMasterMode2(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)))
 
                                             Case 38
-                                                RaiseEvent_AnsFimLeaveMasterMode(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)))
+                                                RaiseEvent_AnsFimLeaveMasterMode(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)))
 
                                             Case 53
-                                                RaiseEvent_AnsFimAddUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)))
+                                                RaiseEvent_AnsFimAddUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)))
 
                                             Case 48
                                                 USRMSG = Mid(sThisData, 43)
@@ -692,15 +692,15 @@ Partial Public Class GalleVex
                                                     ' counts as zero users.
                                                     iCtr = CInt("&H" & Mid(sThisData, 43))
                                                 End If
-                                                RaiseEvent_AnsFimGetNumberOfUsers(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt(iCtr))
+                                                RaiseEvent_AnsFimGetNumberOfUsers(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), CUInt(iCtr))
 
                                             Case 18, 19
                                                 USRMSG = ""
                                                 ' The text field is decoded only when the full field
                                                 ' length is present. Otherwise the identify event
                                                 ' carries an empty string.
-                                                If Len(Mid(sThisData, 43, MSG_QUEUE_TYPE_SolveAllAddressConflicts)) = MSG_QUEUE_TYPE_SolveAllAddressConflicts Then
-                                                    For iCtr = 1 To MSG_QUEUE_TYPE_DoFastScan
+                                                If Len(Mid(sThisData, 43, 20)) = 20 Then
+                                                    For iCtr = 1 To 10
                                                         ' Each hex pair starting at char 43 becomes one
                                                         ' character of the text.
                                                         USRMSG = USRMSG & Chr(CByte("&H" & Mid(sThisData, 43 + 2 * (iCtr - 1), 2)))
@@ -716,27 +716,27 @@ Partial Public Class GalleVex
                                                 Else
                                                     iCtr = CInt("&H" & Mid(sThisData, 65, 2))
                                                 End If
-                                                RaiseEvent_AnsFimIdentifyUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), USRMSG, CByte(iCtr))
+                                                RaiseEvent_AnsFimIdentifyUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), USRMSG, CByte(iCtr))
 
                                             Case 24
-                                                RaiseEvent_AnsFimVerifyUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)))
+                                                RaiseEvent_AnsFimVerifyUser(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)))
 
                                             Case 4
-                                                RaiseEvent_AnsFimGetFirmwareVersion(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)))
+                                                RaiseEvent_AnsFimGetFirmwareVersion(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)))
 
                                             Case 5
-                                                RaiseEvent_AnsFimGetDeviceInfo(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)))
+                                                RaiseEvent_AnsFimGetDeviceInfo(uiNodeAddress, sEUI64, ucFimIdx, CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)))
 
                                             ' Listing these command codes keeps them from falling
                                             ' into the generic transceive event below.
                                             Case 7, 26, 40, 50
 
                                             Case Else
-                                                RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
+                                                RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
 
                                         End Select
                                     Else
-                                        RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_StopFastScan, 8)), CUInt("&H" & Mid(sThisData, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
+                                        RaiseEvent_AnsFimTransceive(uiNodeAddress, sEUI64, ucFimIdx, 0, CUInt("&H" & Mid(sThisData, 3, 8)), CUInt("&H" & Mid(sThisData, 11, 8)), CUInt("&H" & Mid(sThisData, 19, 8)), CUInt("&H" & Mid(sThisData, 27, 8)), CUInt("&H" & Mid(sThisData, 35, 8)), Mid(sThisData, 43))
                                     End If
                                 Else
                                     RaiseEvent_AnsError(uiNodeAddress, sEUI64, ucOpcode, ucExtOpcode, 1)
@@ -944,7 +944,7 @@ Partial Public Class GalleVex
                             End If
 
                         Case 34
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+                            If KLib.ChkHexString(sThisData, 20) Then
 
                                 'Log index + log entry
                                 RaiseEvent_AnsOfflineLogRead(uiNodeAddress, sEUI64, CUInt("&H" & Mid(sThisData, 1, 4)), Mid(sThisData, 5))
@@ -964,7 +964,7 @@ Partial Public Class GalleVex
                         ' The unsolicited log report arrives through this same answer path. It
                         ' raises the OnOfflineLog event instead of an answer event.
                         Case 48
-                            If KLib.ChkHexString(sThisData, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+                            If KLib.ChkHexString(sThisData, 20) Then
                                 'Unsolicited Log Reporting
                                 RaiseEvent_OnOfflineLog(uiNodeAddress, sEUI64, CUInt("&H" & Mid(sThisData, 1, 4)), Mid(sThisData, 5))
 

@@ -203,9 +203,8 @@ Partial Public Class GalleVex
                     ' therefore holds the highest address that reaches that percent.
                     ucAddressNum = (100 * uiPrgAddrCount) / uiPrgAddrTotal
                     ' The count never passes the total, and this bound keeps the index inside the
-                    ' 0..100 array. PROD_EXE_TMO_DEF is 100 and serves here as the percent
-                    ' ceiling.
-                    If ucAddressNum > PROD_EXE_TMO_DEF Then ucAddressNum = PROD_EXE_TMO_DEF
+                    ' 0..100 array.
+                    If ucAddressNum > 100 Then ucAddressNum = 100
                     m_UpdateFlashHandler.uiProgressAddresses(ucAddressNum) = uiAddress
                 End If
             Next
@@ -276,7 +275,7 @@ Partial Public Class GalleVex
     End Sub
 
     Private Sub Execution_UpdateNodeFlash_RaisePercentageAllDone()
-        Const ucPercentage As Byte = PROD_EXE_TMO_DEF
+        Const ucPercentage As Byte = 100
         ' The final 100 ignores the timer, so it is raised even right after another report. It is
         ' skipped only when 100 was already the last value reported.
         If ucPercentage <> m_UpdateFlashHandler.ucLastReportedProgress Then

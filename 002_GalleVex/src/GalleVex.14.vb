@@ -325,7 +325,7 @@ Partial Public Class GalleVex
                 End If
                 sARG = sARG & Hex2(CByte(0))        'Complete erase indicator = 0
             End If
-            ucRet = ucExecution_UpdateNodeFlash_Thread_Transceive(MSG_QUEUE_TYPE_NetworkScanSetLatency, _
+            ucRet = ucExecution_UpdateNodeFlash_Thread_Transceive(PROD_EXE_CMD_0_EraseFlash, _
                                                                     sARG, True, True, True, True, sFRAME)
 
             ' A reply that fails to parse uses up an attempt just like a transceive failure. Three
@@ -423,7 +423,7 @@ Partial Public Class GalleVex
             ucRetryCounter = ucRetryCounter - 1
             sARG = sProgArg
             ucRet = ucExecution_UpdateNodeFlash_Thread_Transceive( _
-                                                                MSG_QUEUE_TYPE_NetworkScanSetSlowScanClockPeriod, _
+                                                                PROD_EXE_CMD_0_ProgramAndVerifyFlash, _
                                                                 sARG, True, True, _
                                                                 True, True, sFRAME)
             If ucRet = MSG_NOERROR Then
@@ -565,7 +565,7 @@ Partial Public Class GalleVex
                         Hex4(m_UpdateFlashHandler.uis19_FlashHeader_CRC16_EndAddress(ucFLIDX(ucFlashSlotIdx)))
             End If
             ucRet = ucExecution_UpdateNodeFlash_Thread_Transceive( _
-                                                        MSG_QUEUE_TYPE_NetworkScanSetSlowScanKeepAliveFactor, _
+                                                        PROD_EXE_CMD_0_GetCRC16Flash, _
                                                         sARG, True, True, True, True, sFRAME)
 
             ' A reply whose echoed range differs from the request counts as a failed attempt, and

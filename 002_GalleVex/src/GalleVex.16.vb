@@ -149,7 +149,7 @@ Partial Public Class GalleVex
             Execution_ChangeNodeAddress_OnTimer()
             Execution_UpdateNodeFlash_OnTimer()
 
-            For ucSubNodeRange = 0 To 1049
+            For ucSubNodeRange = 0 To PROD_NODE_ARRAY_SIZE - 1
 
                 If m_NodeArray(ucSubNodeRange).bConnected = True Then
 

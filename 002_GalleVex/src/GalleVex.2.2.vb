@@ -276,11 +276,11 @@ L0:
                 uiMsgQueue_Type = CUInt("&H" & Mid(m_sMsgQueue_Message, 2, 4))
                 uiSize = CInt("&H" & Mid(m_sMsgQueue_Message, 2 + 4, 4))
 
-                sMsgArg = Mid(m_sMsgQueue_Message, MSG_QUEUE_TYPE_DoFastScan, uiSize)
+                sMsgArg = Mid(m_sMsgQueue_Message, 2 + 4 + 4, uiSize)
 
                 ' Removes the message just read. When it was the last one, Mid returns an empty
                 ' string.
-                m_sMsgQueue_Message = Mid(m_sMsgQueue_Message, MSG_QUEUE_TYPE_DoFastScan + uiSize)
+                m_sMsgQueue_Message = Mid(m_sMsgQueue_Message, 2 + 4 + 4 + uiSize)
                 Return True
             Else
                 bMSG_QUEUE_MessageGet = False
@@ -409,9 +409,9 @@ L0:     LOG_SaveLog("bMSG_QUEUE_MethRetGet: Exception Error")
                 uiMsgQueue_Type = CUInt("&H" & Mid(m_sMsgQueue_Event, 2, 4))
                 uiSize = CInt("&H" & Mid(m_sMsgQueue_Event, 2 + 4, 4))
 
-                sMsgArg = Mid(m_sMsgQueue_Event, MSG_QUEUE_TYPE_DoFastScan, uiSize)
+                sMsgArg = Mid(m_sMsgQueue_Event, 2 + 4 + 4, uiSize)
 
-                m_sMsgQueue_Event = Mid(m_sMsgQueue_Event, MSG_QUEUE_TYPE_DoFastScan + uiSize)
+                m_sMsgQueue_Event = Mid(m_sMsgQueue_Event, 2 + 4 + 4 + uiSize)
                 Return True
             Else
                 bMSG_QUEUE_EventGet = False

@@ -12,9 +12,9 @@ Partial Public Class GalleVex
     Public Sub New()
         ' The bound is the upper index, so this holds 257 entries, indices 0 to 256.
         m_ProductList = New KPROD_T_PRODUCTLIST(256) {}
-        ' The upper index is one below the constant, so the array holds exactly that many entries,
-        ' indices 0 to the constant minus one.
-        m_NodeArray = New KPROD_T_NODE(MSG_QUEUE_TYPE_AnsMifareValueIncrement - 1) {}
+        ' The bound is the upper index, so this holds PROD_NODE_ARRAY_SIZE + 1 entries; the node
+        ' loops walk indices 0 to PROD_NODE_ARRAY_SIZE - 1.
+        m_NodeArray = New KPROD_T_NODE(PROD_NODE_ARRAY_SIZE) {}
 
         MSG_QUEUE_Init()
         m_oThread = New Thread(AddressOf KProd_Thread)

@@ -66,7 +66,7 @@ Partial Public Class GalleVex
     Public Function DisplayWrite(ByVal uiAddressTo As UInt32, ByVal sText0 As String, ByVal sText1 As String, Optional ByVal ucBacklitTime_ds As Byte = 0) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayWrite(sText0, sText1, ucBacklitTime_ds)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -76,7 +76,7 @@ Partial Public Class GalleVex
     Public Function DisplayWrite(ByVal sEUI64 As String, ByVal sText0 As String, ByVal sText1 As String, Optional ByVal ucBacklitTime_ds As Byte = 0) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayWrite(sText0, sText1, ucBacklitTime_ds)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -92,13 +92,13 @@ Partial Public Class GalleVex
     Public Function DisplayClear(ByVal uiAddressTo As UInt32) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayClear()
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     Public Function DisplayClear(ByVal sEUI64 As String) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayClear()
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -116,25 +116,25 @@ Partial Public Class GalleVex
     Public Function DisplayBacklitSwitchOn(ByVal uiAddressTo As UInt32) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayBacklitSwitch(1)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     Public Function DisplayBacklitSwitchOn(ByVal sEUI64 As String) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayBacklitSwitch(1)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     Public Function DisplayBacklitSwitchOff(ByVal uiAddressTo As UInt32) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayBacklitSwitch(0)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
     Public Function DisplayBacklitSwitchOff(ByVal sEUI64 As String) As Byte
         Dim arguments As String
         arguments = CalcArg_DisplayBacklitSwitch(0)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Display, arguments, True, False)
     End Function
 
 #End Region
@@ -149,7 +149,7 @@ Partial Public Class GalleVex
         ucSubCommand = 4
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareATQA_UID_Get(ByVal sEUI64 As String) As Byte
@@ -157,7 +157,7 @@ Partial Public Class GalleVex
         ucSubCommand = 4
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareHalt(ByVal uiAddressTo As UInt32) As Byte
@@ -165,7 +165,7 @@ Partial Public Class GalleVex
         ucSubCommand = 6
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareHalt(ByVal sEUI64 As String) As Byte
@@ -173,7 +173,7 @@ Partial Public Class GalleVex
         ucSubCommand = 6
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareWakeUp(ByVal uiAddressTo As UInt32) As Byte
@@ -181,7 +181,7 @@ Partial Public Class GalleVex
         ucSubCommand = 7
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareWakeUp(ByVal sEUI64 As String) As Byte
@@ -189,7 +189,7 @@ Partial Public Class GalleVex
         ucSubCommand = 7
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareLogin(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal ucKeyAB As Byte, ByVal sKey As String) As Byte
@@ -200,7 +200,7 @@ Partial Public Class GalleVex
         ' appended unchecked, so it must already be hex text.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.Hex2(ucKeyAB) + sKey
 
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareLogin(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal ucKeyAB As Byte, ByVal sKey As String) As Byte
@@ -209,7 +209,7 @@ Partial Public Class GalleVex
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.Hex2(ucKeyAB) + sKey
 
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockRead(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte) As Byte
@@ -217,7 +217,7 @@ Partial Public Class GalleVex
         ucSubCommand = 9
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockRead(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte) As Byte
@@ -225,7 +225,7 @@ Partial Public Class GalleVex
         ucSubCommand = 9
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockWrite(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal sData As String) As Byte
@@ -235,7 +235,7 @@ Partial Public Class GalleVex
         ' sData is appended unchecked after the block number, so the caller must supply it as hex
         ' text.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + sData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockWrite(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal sData As String) As Byte
@@ -243,7 +243,7 @@ Partial Public Class GalleVex
         ucSubCommand = 10
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + sData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockBackUp(ByVal uiAddressTo As UInt32, ByVal ucBlockNumberFrom As Byte, ByVal ucBlockNumberTo As Byte) As Byte
@@ -252,7 +252,7 @@ Partial Public Class GalleVex
         Dim arguments As String
         ' The source block comes first, then the target block.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumberFrom) + KLib.Hex2(ucBlockNumberTo)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareBlockBackUp(ByVal sEUI64 As String, ByVal ucBlockNumberFrom As Byte, ByVal ucBlockNumberTo As Byte) As Byte
@@ -260,7 +260,7 @@ Partial Public Class GalleVex
         ucSubCommand = 11
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumberFrom) + KLib.Hex2(ucBlockNumberTo)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSectorRead(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte) As Byte
@@ -268,7 +268,7 @@ Partial Public Class GalleVex
         ucSubCommand = 12
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSectorRead(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte) As Byte
@@ -276,7 +276,7 @@ Partial Public Class GalleVex
         ucSubCommand = 12
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSectorWrite(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal sData As String) As Byte
@@ -285,7 +285,7 @@ Partial Public Class GalleVex
         Dim arguments As String
         ' sData is appended unchecked after the block number, as in the block write.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + sData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSectorWrite(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal sData As String) As Byte
@@ -293,7 +293,7 @@ Partial Public Class GalleVex
         ucSubCommand = 13
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + sData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueRead(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte) As Byte
@@ -301,7 +301,7 @@ Partial Public Class GalleVex
         ucSubCommand = 14
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueRead(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte) As Byte
@@ -309,7 +309,7 @@ Partial Public Class GalleVex
         ucSubCommand = 14
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueWrite(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal i32Value As Int32, ByVal ucAddress As Byte) As Byte
@@ -319,7 +319,7 @@ Partial Public Class GalleVex
         ' The value follows the block number and ucAddress comes last. Changing this order changes
         ' the packet the device receives.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Value) + KLib.Hex2(ucAddress)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueWrite(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal i32Value As Int32, ByVal ucAddress As Byte) As Byte
@@ -327,7 +327,7 @@ Partial Public Class GalleVex
         ucSubCommand = 15
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Value) + KLib.Hex2(ucAddress)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
     Public Function MifareValueIncrement(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal i32Delta As Int32) As Byte
         Dim ucSubCommand As Byte
@@ -338,7 +338,7 @@ Partial Public Class GalleVex
         ' operation.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Delta)
 
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueIncrement(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal i32Delta As Int32) As Byte
@@ -347,7 +347,7 @@ Partial Public Class GalleVex
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Delta)
 
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueDecrement(ByVal uiAddressTo As UInt32, ByVal ucBlockNumber As Byte, ByVal i32Delta As Int32) As Byte
@@ -355,7 +355,7 @@ Partial Public Class GalleVex
         ucSubCommand = 17
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Delta)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueDecrement(ByVal sEUI64 As String, ByVal ucBlockNumber As Byte, ByVal i32Delta As Int32) As Byte
@@ -363,7 +363,7 @@ Partial Public Class GalleVex
         ucSubCommand = 17
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumber) + KLib.SignedInt32ToHex8TwosComplement(i32Delta)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
     Public Function MifareValueRestore(ByVal uiAddressTo As UInt32, ByVal ucBlockNumberFrom As Byte, ByVal ucBlockNumberTo As Byte) As Byte
         Dim ucSubCommand As Byte
@@ -371,7 +371,7 @@ Partial Public Class GalleVex
         Dim arguments As String
         ' The source block comes first, then the target block, as in the backup.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumberFrom) + KLib.Hex2(ucBlockNumberTo)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareValueRestore(ByVal sEUI64 As String, ByVal ucBlockNumberFrom As Byte, ByVal ucBlockNumberTo As Byte) As Byte
@@ -379,7 +379,7 @@ Partial Public Class GalleVex
         ucSubCommand = 18
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucBlockNumberFrom) + KLib.Hex2(ucBlockNumberTo)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
     ''' <summary>
     ''' Security level and key commands take sub commands 1 to 3 from the same number space as the
@@ -390,7 +390,7 @@ Partial Public Class GalleVex
         ucSubCommand = &H1
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSecurityLevelRead(ByVal sEUI64 As String) As Byte
@@ -398,7 +398,7 @@ Partial Public Class GalleVex
         ucSubCommand = &H1
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSecurityLevelWrite(ByVal uiAddressTo As UInt32, ByVal ucSecurityLevel As Byte, ByVal ucKeyNumber As Byte, ByVal sKey As String) As Byte
@@ -406,7 +406,7 @@ Partial Public Class GalleVex
         ucSubCommand = &H2
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucSecurityLevel) + KLib.Hex2(ucKeyNumber) + sKey
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareSecurityLevelWrite(ByVal sEUI64 As String, ByVal ucSecurityLevel As Byte, ByVal ucKeyNumber As Byte, ByVal sKey As String) As Byte
@@ -414,14 +414,14 @@ Partial Public Class GalleVex
         ucSubCommand = &H2
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucSecurityLevel) + KLib.Hex2(ucKeyNumber) + sKey
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
     Public Function MifareKeyWrite(ByVal uiAddressTo As UInt32, ByVal ucKeyNumber As Byte, ByVal sKey As String) As Byte
         Dim ucSubCommand As Byte
         ucSubCommand = &H3
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucKeyNumber) + sKey
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 
     Public Function MifareKeyWrite(ByVal sEUI64 As String, ByVal ucKeyNumber As Byte, ByVal sKey As String) As Byte
@@ -429,7 +429,7 @@ Partial Public Class GalleVex
         ucSubCommand = &H3
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucKeyNumber) + sKey
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, MSG_QUEUE_TYPE_SolveAllAddressConflicts, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Mifare, arguments, True, False)
     End Function
 #End Region
 
@@ -447,7 +447,7 @@ Partial Public Class GalleVex
         ' code, expected receive size, then data. sFimHexData is appended unchecked, so it must
         ' already be hex text.
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucFimNum) + KLib.Hex8(uiFimCommand) + KLib.Hex8(uiFimParam1) + KLib.Hex8(uiFimParam2) + KLib.Hex8(uiFimErrorCode) + KLib.Hex4(uiRxExpectedDataSize) + sFimHexData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     Public Function FimTransceive(ByVal sEUI64 As String, ByVal ucFimNum As Byte, ByVal uiFimCommand As UInt32, ByVal uiFimParam1 As UInt32, ByVal uiFimParam2 As UInt32, ByVal uiFimErrorCode As UInt32, ByVal sFimHexData As String, ByVal uiRxExpectedDataSize As UInt32) As Byte
@@ -455,7 +455,7 @@ Partial Public Class GalleVex
         ucSubCommand = &H2
         Dim arguments As String
         arguments = KLib.Hex2(ucSubCommand) + KLib.Hex2(ucFimNum) + KLib.Hex8(uiFimCommand) + KLib.Hex8(uiFimParam1) + KLib.Hex8(uiFimParam2) + KLib.Hex8(uiFimErrorCode) + KLib.Hex4(uiRxExpectedDataSize) + sFimHexData
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -487,13 +487,13 @@ Partial Public Class GalleVex
     Public Function FimGetTemplate(ByVal uiAddressTo As UInt32, ByVal ucFimNum As Byte) As Byte
         Dim arguments As String
         arguments = CalcArg_FimGetTemplate(ucFimNum)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     Public Function FimGetTemplate(ByVal sEUI64 As String, ByVal ucFimNum As Byte) As Byte
         Dim arguments As String
         arguments = CalcArg_FimGetTemplate(ucFimNum)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
 
@@ -522,13 +522,13 @@ Partial Public Class GalleVex
     Public Function FimInstantMatching(ByVal uiAddressTo As UInt32, ByVal ucFimNum As Byte, ByVal sFimTemplate As String) As Byte
         Dim arguments As String
         arguments = CalcArg_FimInstantMatching(ucFimNum, sFimTemplate)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     Public Function FimInstantMatching(ByVal sEUI64 As String, ByVal ucFimNum As Byte, ByVal sFimTemplate As String) As Byte
         Dim arguments As String
         arguments = CalcArg_FimInstantMatching(ucFimNum, sFimTemplate)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -567,13 +567,13 @@ Partial Public Class GalleVex
     Public Function FimDeleteAllUsers(ByVal uiAddressTo As UInt32, ByVal ucFimNum As Byte, Optional ByVal bFimIncludeMaster As Boolean = False) As Byte
         Dim arguments As String
         arguments = CalcArg_FimDeleteAllUsers(ucFimNum, bFimIncludeMaster)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     Public Function FimDeleteAllUsers(ByVal sEUI64 As String, ByVal ucFimNum As Byte, Optional ByVal bFimIncludeMaster As Boolean = False) As Byte
         Dim arguments As String
         arguments = CalcArg_FimDeleteAllUsers(ucFimNum, bFimIncludeMaster)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     ''' <summary>
@@ -599,9 +599,7 @@ Partial Public Class GalleVex
             sFimHexData += KLib.Hex2(CByte(Asc(Mid(sFimUserIdent, index, 1))))
         Next
 
-        ' The second argument is the same constant 20 that the card commands send, so changing
-        ' MSG_QUEUE_TYPE_SolveAllAddressConflicts changes this check as well.
-        If (KLib.ChkHexString(sFimHexData, MSG_QUEUE_TYPE_SolveAllAddressConflicts) = True) Then
+        If (KLib.ChkHexString(sFimHexData, 20) = True) Then
             'Ending zero
             sFimHexData += "00"
         Else
@@ -624,13 +622,13 @@ Partial Public Class GalleVex
     Public Function FimDeleteUser(ByVal uiAddressTo As UInt32, ByVal ucFimNum As Byte, ByVal sFimUserIdent As String) As Byte
         Dim arguments As String
         arguments = CalcArg_FimDeleteUser(ucFimNum, sFimUserIdent)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 
     Public Function FimDeleteUser(ByVal sEUI64 As String, ByVal ucFimNum As Byte, ByVal sFimUserIdent As String) As Byte
         Dim arguments As String
         arguments = CalcArg_FimDeleteUser(ucFimNum, sFimUserIdent)
-        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arguments, True, False)
+        Return Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arguments, True, False)
     End Function
 #End Region
 

@@ -23,10 +23,7 @@ Partial Public Class GalleVex
         For j As Integer = 1 To Len(PROD_NITGEN_DEVICE_PASSWORD_STRING)
             sPassword &= Hex2(Asc(Mid(PROD_NITGEN_DEVICE_PASSWORD_STRING, j, 1)))
         Next
-        ' PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds (30) is passed to ChkHexString here. The identity
-        ' builders pass MSG_QUEUE_TYPE_SolveAllAddressConflicts (20) instead. Changing either
-        ' constant changes this check too, not just its namesake use.
-        If ChkHexString(sPassword, PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds) Then
+        If ChkHexString(sPassword, 30) Then
             sArgs &= sPassword & "00"
         Else
             ' A rejected password leaves only "zzz" as the payload. This is the same marker the
@@ -53,11 +50,11 @@ Partial Public Class GalleVex
     ''' </summary>
     Public Function FimEnterMasterMode2(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte) As Byte
         Dim arg As String = CalcArg_FimEnterMasterMode2(ucFimNum)
-        FimEnterMasterMode2 = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arg, True, False)
+        FimEnterMasterMode2 = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arg, True, False)
     End Function
     Public Function FimEnterMasterMode2(ByVal sEUI64 As String, ByVal ucFimNum As Byte) As Byte
         Dim arg As String = CalcArg_FimEnterMasterMode2(ucFimNum)
-        FimEnterMasterMode2 = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arg, True, False)
+        FimEnterMasterMode2 = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arg, True, False)
     End Function
 
     ''' <summary>
@@ -85,11 +82,11 @@ Partial Public Class GalleVex
     End Function
     Public Function FimLeaveMasterMode(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte) As Byte
         Dim arg As String = CalcArg_FimLeaveMasterMode(ucFimNum)
-        FimLeaveMasterMode = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, arg, True, False)
+        FimLeaveMasterMode = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, arg, True, False)
     End Function
     Public Function FimLeaveMasterMode(ByVal sEUI64 As String, ByVal ucFimNum As Byte) As Byte
         Dim arg As String = CalcArg_FimLeaveMasterMode(ucFimNum)
-        FimLeaveMasterMode = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, arg, True, False)
+        FimLeaveMasterMode = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, arg, True, False)
     End Function
 
 
@@ -122,9 +119,7 @@ Partial Public Class GalleVex
         For j As Integer = 1 To Len(sFimUserIdent)
             sU2 &= Hex2(Asc(Mid(sFimUserIdent, j, 1)))
         Next
-        ' MSG_QUEUE_TYPE_SolveAllAddressConflicts (20) is also the offline delete subcommand.
-        ' Changing its value changes this check as well.
-        If ChkHexString(sU2, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+        If ChkHexString(sU2, 20) Then
             ' The "00" after the hex identity is its NUL terminator. Removing it would run the
             ' identity into the zero block that follows.
             sArgs &= sU2 & "00"
@@ -191,7 +186,7 @@ Partial Public Class GalleVex
         Optional ByVal sFimTemplate1 As String = "") As Byte
         ' bio template always retrurned by sensor; do not save as master if template is for remote verification: the remote verification token does not need time of execution overhead to seach for user in sd memory by the template; save as master if template is orginal to make admin data on uart
         Dim bSaveAsMaster As Boolean = False
-        FimAddUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimAddUser(ucFimNum, bSaveAsMaster, sFimUserIdent, sFimTemplate0, sFimTemplate1), True, False)
+        FimAddUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimAddUser(ucFimNum, bSaveAsMaster, sFimUserIdent, sFimTemplate0, sFimTemplate1), True, False)
     End Function
     Public Function FimAddUser( _
         ByVal sEUI64 As String, _
@@ -201,7 +196,7 @@ Partial Public Class GalleVex
         Optional ByVal sFimTemplate1 As String = "") As Byte
         ' bio template always retrurned by sensor; do not save as master if template is for remote verification: the remote verification token does not need time of execution overhead to seach for user in sd memory by the template; save as master if template is orginal to make admin data on uart
         Dim bSaveAsMaster As Boolean = False
-        FimAddUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimAddUser(ucFimNum, bSaveAsMaster, sFimUserIdent, sFimTemplate0, sFimTemplate1), True, False)
+        FimAddUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimAddUser(ucFimNum, bSaveAsMaster, sFimUserIdent, sFimTemplate0, sFimTemplate1), True, False)
     End Function
 
     ''' <summary>
@@ -228,12 +223,12 @@ Partial Public Class GalleVex
     Public Function FimGetNumberOfUsers( _
         ByVal uiAddressTo As UInteger, _
         ByVal ucFimNum As Byte) As Byte
-        FimGetNumberOfUsers = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetNumberOfUsers(ucFimNum), True, False)
+        FimGetNumberOfUsers = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimGetNumberOfUsers(ucFimNum), True, False)
     End Function
     Public Function FimGetNumberOfUsers( _
         ByVal sEUI64 As String, _
         ByVal ucFimNum As Byte) As Byte
-        FimGetNumberOfUsers = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetNumberOfUsers(ucFimNum), True, False)
+        FimGetNumberOfUsers = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimGetNumberOfUsers(ucFimNum), True, False)
     End Function
 
     Private Function CalcArg_FimIdentifyUser(ByVal ucFimNum As Byte, ByVal sFimUserIdent As String) As String
@@ -262,7 +257,7 @@ Partial Public Class GalleVex
             For j As Integer = 1 To Len(sFimUserIdent)
                 sU2 &= Hex2(Asc(Mid(sFimUserIdent, j, 1)))
             Next
-            If ChkHexString(sU2, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+            If ChkHexString(sU2, 20) Then
                 sArgs &= sU2 & "00"
             Else
                 ' Only the identity payload is replaced by "zzz". Command &H13 and offset 12 are
@@ -283,10 +278,10 @@ Partial Public Class GalleVex
              & sArgs
     End Function
     Public Function FimIdentifyUser(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte, Optional ByVal sFimUserIdent As String = "") As Byte
-        FimIdentifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimIdentifyUser(ucFimNum, sFimUserIdent), True, False)
+        FimIdentifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimIdentifyUser(ucFimNum, sFimUserIdent), True, False)
     End Function
     Public Function FimIdentifyUser(ByVal sEUI64 As String, ByVal ucFimNum As Byte, Optional ByVal sFimUserIdent As String = "") As Byte
-        FimIdentifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimIdentifyUser(ucFimNum, sFimUserIdent), True, False)
+        FimIdentifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimIdentifyUser(ucFimNum, sFimUserIdent), True, False)
     End Function
 
     ''' <summary>
@@ -307,7 +302,7 @@ Partial Public Class GalleVex
         For j As Integer = 1 To Len(sFimUserIdent)
             sU2 &= Hex2(Asc(Mid(sFimUserIdent, j, 1)))
         Next
-        If ChkHexString(sU2, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+        If ChkHexString(sU2, 20) Then
             sArgs &= sU2 & "00"
         Else
             ' On a failed check the template is still appended after "zzz", so the frame then
@@ -327,10 +322,10 @@ Partial Public Class GalleVex
              & sArgs
     End Function
     Public Function FimVerifyUser(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte, ByVal sFimUserIdent As String, ByVal sFimTemplate As String) As Byte
-        FimVerifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimVerifyUser(ucFimNum, sFimUserIdent, sFimTemplate), True, False)
+        FimVerifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimVerifyUser(ucFimNum, sFimUserIdent, sFimTemplate), True, False)
     End Function
     Public Function FimVerifyUser(ByVal sEUI64 As String, ByVal ucFimNum As Byte, ByVal sFimUserIdent As String, ByVal sFimTemplate As String) As Byte
-        FimVerifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimVerifyUser(ucFimNum, sFimUserIdent, sFimTemplate), True, False)
+        FimVerifyUser = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimVerifyUser(ucFimNum, sFimUserIdent, sFimTemplate), True, False)
     End Function
  
     ''' <summary>
@@ -354,10 +349,10 @@ Partial Public Class GalleVex
              & sArgs
     End Function
     Public Function FimGetFirmwareVersion(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte) As Byte
-        FimGetFirmwareVersion = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetFirmwareVersion(ucFimNum), True, False)
+        FimGetFirmwareVersion = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimGetFirmwareVersion(ucFimNum), True, False)
     End Function
     Public Function FimGetFirmwareVersion(ByVal sEUI64 As String, ByVal ucFimNum As Byte) As Byte
-        FimGetFirmwareVersion = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetFirmwareVersion(ucFimNum), True, False)
+        FimGetFirmwareVersion = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimGetFirmwareVersion(ucFimNum), True, False)
     End Function
 
     Private Function CalcArg_FimGetDeviceInfo(ByVal ucFimNum As Byte) As String
@@ -373,10 +368,10 @@ Partial Public Class GalleVex
                                    & ""
     End Function
     Public Function FimGetDeviceInfo(ByVal uiAddressTo As UInteger, ByVal ucFimNum As Byte) As Byte
-        FimGetDeviceInfo = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetDeviceInfo(ucFimNum), True, False)
+        FimGetDeviceInfo = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_FIM, CalcArg_FimGetDeviceInfo(ucFimNum), True, False)
     End Function
     Public Function FimGetDeviceInfo(ByVal sEUI64 As String, ByVal ucFimNum As Byte) As Byte
-        FimGetDeviceInfo = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_NITGEN_ANSWER_LEN_MIN, CalcArg_FimGetDeviceInfo(ucFimNum), True, False)
+        FimGetDeviceInfo = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_FIM, CalcArg_FimGetDeviceInfo(ucFimNum), True, False)
     End Function
 #End Region
 
@@ -432,7 +427,7 @@ Partial Public Class GalleVex
         For uiPos = 1 To Len(sData)
             sArg &= Hex2(Asc(Mid(sData, uiPos, 1)))
         Next uiPos
-        ' &H19 (25) is passed where the fingerprint commands pass PROD_NITGEN_ANSWER_LEN_MIN.
+        ' &H19 (25) is passed where the fingerprint commands pass PROD_EXE_CMD_0_FIM.
         UartSend = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H19, sArg, True, False)
         Exit Function
 L0:
@@ -571,9 +566,8 @@ L0:
             ByVal uiAddressTo As UInteger) As Byte
         Dim sArg As String
 
-        ' MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod is used here only for its value, 16.
         ' The offline subcommands of &H1D are 16 to 21 for users and 32 to 35 for the log.
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod) 'subcommand
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserNum) 'subcommand
         OfflineUserNum = Execution_Instruction_Start_QUEUE_AND_WAIT( _
                             "A"c, _
                             uiAddressTo, _
@@ -587,7 +581,7 @@ L0:
                 ByVal sEUI64 As String) As Byte
         Dim sArg As String
 
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod) 'subcommand
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserNum) 'subcommand
         OfflineUserNum = Execution_Instruction_Start_QUEUE_AND_WAIT( _
                         "E"c, _
                         0, _
@@ -602,27 +596,27 @@ L0:
                                    ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 17 followed by the user ID in four-hex-digit form.
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanUpperAddress) & Hex4(uiUserId) 'subcommand
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserGet) & Hex4(uiUserId) 'subcommand
         OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
     End Function
 
     Public Function OfflineUserGet(ByVal sEUI64 As String, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanUpperAddress) & Hex4(uiUserId) 'subcommand
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserGet) & Hex4(uiUserId) 'subcommand
         OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
     End Function
     Public Function OfflineUserCheck(ByVal uiAddressTo As UInteger, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 18, with the same ID encoding as OfflineUserGet.
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanKeepAliveFactor) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserChk) & Hex4(uiUserId)
         OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
     End Function
     Public Function OfflineUserCheck(ByVal sEUI64 As String, _
                             ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
-        sArg = Hex2(MSG_QUEUE_TYPE_NetworkScanGetSlowScanKeepAliveFactor) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserChk) & Hex4(uiUserId)
         OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
     End Function
 
@@ -631,14 +625,14 @@ L0:
                                    ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 19 adds the user ID to the offline list.
-        sArg = Hex2(MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserAdd) & Hex4(uiUserId)
         OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
 
     End Function
     Public Function OfflineUserAdd(ByVal sEUI64 As String, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
-        sArg = Hex2(MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserAdd) & Hex4(uiUserId)
         OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
 
     End Function
@@ -647,13 +641,13 @@ L0:
                                    ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 20 removes a single user ID.
-        sArg = Hex2(MSG_QUEUE_TYPE_SolveAllAddressConflicts) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserDel) & Hex4(uiUserId)
         OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
     End Function
     Public Function OfflineUserDel(ByVal sEUI64 As String, _
                                    ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
-        sArg = Hex2(MSG_QUEUE_TYPE_SolveAllAddressConflicts) & Hex4(uiUserId)
+        sArg = Hex2(PROD_EXE_CMD_1_Offline_UserDel) & Hex4(uiUserId)
         OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
     End Function
 

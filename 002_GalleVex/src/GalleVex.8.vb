@@ -578,7 +578,7 @@ Partial Public Class GalleVex
                 Return True
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return False
 
@@ -598,7 +598,7 @@ Partial Public Class GalleVex
                 Return True
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return False
 
@@ -614,7 +614,7 @@ Partial Public Class GalleVex
                 Return True
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return False
 
@@ -631,7 +631,7 @@ Partial Public Class GalleVex
                 Return True
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return False
 
@@ -651,7 +651,7 @@ Partial Public Class GalleVex
             End If
 
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         ' Returns False both when there is no match and when there are several. uiNodeIdx then
         ' holds the last matching slot, or is untouched when there is none, so use it only when
@@ -678,7 +678,7 @@ Partial Public Class GalleVex
             End If
 
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         ' Same rule as for addresses: True only for exactly one connected node with this EUI64,
         ' and uiNodeIdx is the last match.
@@ -705,7 +705,7 @@ Partial Public Class GalleVex
                 Return True
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return False
 
@@ -727,7 +727,7 @@ Partial Public Class GalleVex
                 Exit Do
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return bAreThereConflicts
 
@@ -748,7 +748,7 @@ Partial Public Class GalleVex
                 Exit Do
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return bAreThereConflicts
 
@@ -769,7 +769,7 @@ Partial Public Class GalleVex
                 Exit Do
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
         Return bBusyNodesFound
 
@@ -792,7 +792,7 @@ Partial Public Class GalleVex
                 Exit Do
             End If
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
 
         Return bAreThereConflicts
@@ -800,19 +800,19 @@ Partial Public Class GalleVex
 
     Private Function bGetLowestFreeAddress(ByRef uiFreeAddress As UInt32) As Boolean
 
-        Dim bIsUsedAddress(MSG_QUEUE_TYPE_AnsReadCFG) As Boolean
+        Dim bIsUsedAddress(PROD_SCAN_UPPER_ADDRESS_MAX) As Boolean
 
         Dim idx As Integer
 
         Dim bFounded As Boolean
 
         'clear
-        For idx = 1 To MSG_QUEUE_TYPE_AnsReadCFG
+        For idx = 1 To PROD_SCAN_UPPER_ADDRESS_MAX
             bIsUsedAddress(idx) = False
         Next
 
         'Seek by connected nodes
-        For idx = 0 To MSG_QUEUE_TYPE_AnsMifareValueRead
+        For idx = 0 To PROD_NODE_ARRAY_SIZE - 1
             If m_NodeArray(idx).bConnected Then
                 ' A connected node's address is used directly as an index. An address above 1022
                 ' throws IndexOutOfRangeException. Address 0 marks slot 0, which the search below
@@ -825,7 +825,7 @@ Partial Public Class GalleVex
         bFounded = False
         ' The search starts at 1, so 0 is never returned as a free address. It returns False only
         ' when every address from 1 to 1022 is taken by a connected node.
-        For idx = 1 To MSG_QUEUE_TYPE_AnsReadCFG
+        For idx = 1 To PROD_SCAN_UPPER_ADDRESS_MAX
             If Not bIsUsedAddress(idx) Then
                 uiFreeAddress = CType(idx, UInt32)
                 bFounded = True
@@ -839,19 +839,19 @@ Partial Public Class GalleVex
 
     Private Function bGetHighestUsedAddress(ByRef uiUsedAddress As UInt32) As Boolean
 
-        Dim bIsUsedAddress(MSG_QUEUE_TYPE_AnsReadCFG) As Boolean
+        Dim bIsUsedAddress(PROD_SCAN_UPPER_ADDRESS_MAX) As Boolean
 
         Dim idx As Integer
 
         Dim bFounded As Boolean
 
         'clear
-        For idx = 1 To MSG_QUEUE_TYPE_AnsReadCFG
+        For idx = 1 To PROD_SCAN_UPPER_ADDRESS_MAX
             bIsUsedAddress(idx) = False
         Next
 
         'Seek by connected nodes
-        For idx = 0 To MSG_QUEUE_TYPE_AnsMifareValueRead
+        For idx = 0 To PROD_NODE_ARRAY_SIZE - 1
             If m_NodeArray(idx).bConnected Then
                 bIsUsedAddress(m_NodeArray(idx).uiAddress) = True
             End If
@@ -860,7 +860,7 @@ Partial Public Class GalleVex
         'Seek used
         bFounded = False
         ' Walks down from 1022 and stops at 1, so a node at address 0 alone gives False.
-        For idx = MSG_QUEUE_TYPE_AnsReadCFG To 1 Step -1
+        For idx = PROD_SCAN_UPPER_ADDRESS_MAX To 1 Step -1
             If bIsUsedAddress(idx) Then
                 uiUsedAddress = CType(idx, UInt32)
                 bFounded = True
@@ -906,7 +906,7 @@ Partial Public Class GalleVex
             m_NodeArray(idx).bConnected = False
 
             idx += 1
-        Loop While idx <= MSG_QUEUE_TYPE_AnsMifareValueRead
+        Loop While idx <= PROD_NODE_ARRAY_SIZE - 1
 
     End Sub
 

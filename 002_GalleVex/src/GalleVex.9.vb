@@ -200,7 +200,7 @@ Partial Public Class GalleVex : Implements IDisposable
         uiKeepAliveTimer_ds = NetworkScan_GetMaxKeepAliveTime()
 
         ' Requires m_NodeArray to hold at least 1050 entries. Only connected nodes are reloaded.
-        For uiNodeIdx = 0 To 1049
+        For uiNodeIdx = 0 To PROD_NODE_ARRAY_SIZE - 1
             If m_NodeArray(uiNodeIdx).bConnected = True Then
                 m_NodeArray(uiNodeIdx).uiKeepAliveTimer_ds = uiKeepAliveTimer_ds
             End If
@@ -568,7 +568,7 @@ L_Exit:
                     ' Skips the 6-character 24-bit prefix and takes 10 characters, the 40-bit
                     ' suffix. This assumes sEUI64_First24b is always 6 characters long.
                     sEUI64_Last40b = Mid(m_NodeArray(uiNodeIdx).sEUI64, 7, 10)
-                    m_oKXP.NodeInhibit(m_NodeArray(uiNodeIdx).uiAddress, False, 3, m_NodeArray(uiNodeIdx).ucKNet_Id, sEUI64_Last40b, PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds)
+                    m_oKXP.NodeInhibit(m_NodeArray(uiNodeIdx).uiAddress, False, 3, m_NodeArray(uiNodeIdx).ucKNet_Id, sEUI64_Last40b, PROD_CHGADDR_INHIBIT_DURATION_ds)
                 Else
                     uiNodeIdx = m_ChgAddrHandler.uiNodeIdxOld
                     m_oKXP.NetworkLocalize(m_NodeArray(uiNodeIdx).uiAddress, True, m_NodeArray(uiNodeIdx).ucRange, True)

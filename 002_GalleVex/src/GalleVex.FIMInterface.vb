@@ -59,7 +59,7 @@ Partial Public Class GalleVex
                     sPayload = Mid$(sArgument, 3)
 
                     Select Case OpcodeByte
-                        Case Is = MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start 'rdDoRead(Payload=Track 1..3 + EUI64Info)
+                        Case Is = PROD_EXE_CMD_1_Mifare_Ontrack 'rdDoRead(Payload=Track 1..3 + EUI64Info)
                             If ChkHexString(Mid$(sPayload, 1, 2), &H2) Then
                                 ucAuxData = CByte("&H" & Mid$(sPayload, 1, 2))
                                 sAuxData = Mid$(sPayload, 3)
@@ -113,9 +113,9 @@ Partial Public Class GalleVex
 
                     Select Case OpcodeByte
                         Case Is = &H1 'iocRead
-                            If Len(sPayload) >= MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod Then
+                            If Len(sPayload) >= 16 Then
                                 If ChkHexString(sPayload, Len(sPayload)) Then
-                                    RaiseEvent_OnTocIdent(uiNodeAddress, sNodeEUI64, CByte("&H" & Mid$(sPayload, 1, 2)), Mid$(sPayload, 3, MSG_QUEUE_TYPE_DoFastScan), CByte("&H" & Mid$(sPayload, MSG_QUEUE_TYPE_NetworkScanSetSlowScanClockPeriod, 2)), CByte("&H" & Mid$(sPayload, MSG_QUEUE_TYPE_NetworkScanSetSlowScanKeepAliveFactor, 2)), Mid$(sPayload, MSG_QUEUE_TYPE_NetworkScanGetSlowScanUpperAddress))
+                                    RaiseEvent_OnTocIdent(uiNodeAddress, sNodeEUI64, CByte("&H" & Mid$(sPayload, 1, 2)), Mid$(sPayload, 3, 10), CByte("&H" & Mid$(sPayload, 13, 2)), CByte("&H" & Mid$(sPayload, 15, 2)), Mid$(sPayload, 17))
                                 End If
                             End If
                         Case Else
@@ -202,7 +202,7 @@ Partial Public Class GalleVex
 
                     Select Case OpcodeByte
                         Case Is = &H30 'ucGetOfflineLog(TimeCounter + LogText + EUI64Info)
-                            If ChkHexString(sPayload, MSG_QUEUE_TYPE_SolveAllAddressConflicts) Then
+                            If ChkHexString(sPayload, 20) Then
                                 ' The first four hex digits are the time counter, e.g. "0010"
                                 ' gives 16. The rest is passed on as log text.
                                 Call RaiseEvent_OnOfflineLog(uiNodeAddress, sNodeEUI64, CUInt("&H" & Mid$(sPayload, 1, 4)), Mid$(sPayload, 5))
@@ -225,13 +225,13 @@ Partial Public Class GalleVex
     ''' <summary>
     ''' Must build the value the same way as
     ''' uiExecutionInstruction_ExtractCmd0Cmd1FromReceivedFrame, because
-    ''' bExecution_Instruction_IsExpectedOpcode compares the two. Opcodes below the threshold
-    ''' constant leave the low byte 0. Other opcodes take the low byte from the first argument byte,
+    ''' bExecution_Instruction_IsExpectedOpcode compares the two. Opcodes below 16 leave the low
+    ''' byte 0. Other opcodes take the low byte from the first argument byte,
     ''' e.g. opcode &amp;H1D with argument "30..." gives &amp;H1D30.
     ''' </summary>
     Private Function uiExecutionInstruction_CalculateCmd0Cmd1ForSendFrame(ByVal ucOpcode As Byte, ByVal sArg As String) As UInt32
         ' Returns the Cmd packed into a 2 byte integer as Cmd_0(bits 7...0) and Cmd_1(bits 15...8)
-        If ucOpcode < MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod Then
+        If ucOpcode < 16 Then
             uiExecutionInstruction_CalculateCmd0Cmd1ForSendFrame = 256 * ucOpcode
         Else
             uiExecutionInstruction_CalculateCmd0Cmd1ForSendFrame = 256 * ucOpcode + CByte("&H" & Mid$(sArg, 1, 2))
@@ -254,7 +254,7 @@ Partial Public Class GalleVex
             ' Received frame to a virtual or in conflict opcode
             ucAuxData = &HFF
         End If
-        If ucAuxData < MSG_QUEUE_TYPE_NetworkScanGetSlowScanClockPeriod Then
+        If ucAuxData < 16 Then
             uiExecutionInstruction_ExtractCmd0Cmd1FromReceivedFrame = 256 * ucAuxData
         Else
             uiExecutionInstruction_ExtractCmd0Cmd1FromReceivedFrame = 256 * ucAuxData + CByte("&H" & Mid$(sFrame, 3, 2))
@@ -291,7 +291,7 @@ Partial Public Class GalleVex
             Exit Function
         End If
         If m_ScanHandler.bFastScanCompletedEventRaised = False Then
-            Execution_UpdateNodeFlash_Start = MSG_QUEUE_TYPE_NetworkScanGetSlowScanUpperAddress
+            Execution_UpdateNodeFlash_Start = 17
             Exit Function
         End If
 
@@ -338,20 +338,20 @@ Partial Public Class GalleVex
             Exit Function
         End If
         If m_ChgAddrHandler.bExe Then
-            Execution_UpdateNodeFlash_Start = MSG_QUEUE_TYPE_NetworkScanSetSlowScanClockPeriod
+            Execution_UpdateNodeFlash_Start = 13
             Exit Function
         End If
         If m_UpdateFlashHandler.bExe Then
-            Execution_UpdateNodeFlash_Start = MSG_QUEUE_TYPE_NetworkScanSetSlowScanUpperAddress
+            Execution_UpdateNodeFlash_Start = 14
             Exit Function
         End If
         If sFilename = "" Then
-            Execution_UpdateNodeFlash_Start = MSG_QUEUE_TYPE_NetworkScanGetSlowScanKeepAliveFactor
+            Execution_UpdateNodeFlash_Start = 18
             Exit Function
         Else
             ' Dir returns an empty string when no normal file matches the name.
             If Dir(sFilename, FileAttribute.Normal) = "" Then
-                Execution_UpdateNodeFlash_Start = MSG_QUEUE_TYPE_NetworkScanGetSlowScanKeepAliveFactor
+                Execution_UpdateNodeFlash_Start = 18
                 Exit Function
             End If
         End If
@@ -425,7 +425,7 @@ Partial Public Class GalleVex
     ''' <summary>
     ''' Sends one request to the node in m_UpdateFlashHandler.uiNodeIdx. It waits first for the send
     ''' result and then, if an answer is expected, for the answer. Each wait lasts up to
-    ''' PROD_SCAN_IDLEPERIOD_ms.
+    ''' PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds.
     ''' </summary>
     Private Function ucExecution_UpdateNodeFlash_Thread_Transceive(ByVal ucOpcode As Byte, ByVal sArg As String, ByVal bRangeStrict As Boolean, ByRef bSentUsingFullProtocol As Boolean, ByVal bForceFullProtocol As Boolean, ByVal bAnswerExpected As Boolean, ByRef sRxFrame As String) As Byte
         ' Possible return values:
@@ -484,7 +484,7 @@ Partial Public Class GalleVex
             ' is then still 0.
             ucExecution_UpdateNodeFlash_Thread_Transceive = 1
             'waiting for a manual transmission event or timeout....
-            m_oEvent_Execution_UpdateNodeFlashTx.WaitOne(PROD_SCAN_IDLEPERIOD_ms)
+            m_oEvent_Execution_UpdateNodeFlashTx.WaitOne(PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds * 100)
 
             Select Case m_UpdateFlashHandler.ucManualTxEventType
                 Case 2
@@ -502,7 +502,7 @@ Partial Public Class GalleVex
                     ' time.
                     ucExecution_UpdateNodeFlash_Thread_Transceive = 1
                     'waiting for a manual Rx event or timeout....
-                    m_oEvent_Execution_UpdateNodeFlashRx.WaitOne(PROD_SCAN_IDLEPERIOD_ms)
+                    m_oEvent_Execution_UpdateNodeFlashRx.WaitOne(PROD_UPDATEFLASH_THREAD_TIMEOUTWAIT_ds * 100)
 
                     Select Case m_UpdateFlashHandler.ucManualRxEventType
                         Case 1

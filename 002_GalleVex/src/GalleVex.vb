@@ -103,10 +103,6 @@ Partial Public Class GalleVex
     Private Const MSG_QUEUE_TYPE_AnsHotReset As Integer = 1020
 
     Private Const MSG_QUEUE_TYPE_AnsGetFwVersion As Integer = 1021
-    ''' <summary>
-    ''' Also the top index of the address tables in bGetLowestFreeAddress and
-    ''' bGetHighestUsedAddress. Usable addresses are therefore 1 to 1022.
-    ''' </summary>
     Private Const MSG_QUEUE_TYPE_AnsReadCFG As Integer = 1022
     Private Const MSG_QUEUE_TYPE_AnsWriteCFG As Integer = 1023
     Private Const MSG_QUEUE_TYPE_AnsLoadFactoryCFG As Integer = 1024
@@ -138,10 +134,6 @@ Partial Public Class GalleVex
     Private Const MSG_QUEUE_TYPE_AnsMifareBlockBackUp As Integer = 1046
     Private Const MSG_QUEUE_TYPE_AnsMifareSectorRead As Integer = 1047
     Private Const MSG_QUEUE_TYPE_AnsMifareSectorWrite As Integer = 1048
-    ''' <summary>
-    ''' Also used as the last index of m_NodeArray in every node loop. Changing it changes how many
-    ''' slots are scanned, not just a message type.
-    ''' </summary>
     Private Const MSG_QUEUE_TYPE_AnsMifareValueRead As Integer = 1049
     Private Const MSG_QUEUE_TYPE_AnsMifareValueWrite As Integer = 1050
     Private Const MSG_QUEUE_TYPE_AnsMifareValueIncrement As Integer = 1051
@@ -231,7 +223,8 @@ Partial Public Class GalleVex
     ''' </summary>
     Private Const PROD_SCAN_UPPER_ADDRESS_MIN As Integer = 1
     ''' <summary>
-    ''' Same value as MSG_QUEUE_TYPE_AnsReadCFG (1022). Fast scans use it as the upper address.
+    ''' Fast scans use it as the upper address. It is also the top index of the address tables in
+    ''' bGetLowestFreeAddress and bGetHighestUsedAddress, so usable addresses are 1 to 1022.
     ''' </summary>
     Private Const PROD_SCAN_UPPER_ADDRESS_MAX As UInt32 = 1022
 
@@ -567,8 +560,7 @@ Partial Public Class GalleVex
     Private Const PROD_NITGEN_INSTRUCTION_LEN_MIN As Integer = 21   'Header(4Byte)+Body(16Byte)+ command(1Byte)
     ''' <summary>
     ''' The minimum answer length, 23, is two bytes more than the minimum instruction length of
-    ''' 21 given above. Every FIM command passes this value where the display commands
-    ''' pass 19 and the card commands pass 20.
+    ''' 21 given above.
     ''' </summary>
     Private Const PROD_NITGEN_ANSWER_LEN_MIN As Integer = 23
     Private Const PROD_NITGEN_INSANS_DATA_LEN_MAX As Integer = 900  'variable data length command with input fat stream of data
