@@ -1,6 +1,6 @@
 ' STAND-IN (part of KxpNode): the state of one played node and its answers to GalleVex's
 ' instructions. Answers are hex text: the opcode Or &H80 first, then what the decoder in
-' 002_GalleVex/src/GalleVex.11.vb reads.
+' 002_GalleVex/src/GalleVex.Answers.vb reads.
 Partial Public Class Node
 
     Public uiAddress As UInteger
