@@ -1,4 +1,4 @@
-' Job 4: changing a node's address, and address and EUI64 conflicts, against the stand-in node.
+' Changing a node's address, and address and EUI64 conflicts, against the stand-in node.
 Public Class AddressTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Jobs 8 to 17: a node's application instructions and unsolicited events, through GalleVex's
+' A node's application instructions and unsolicited events, through GalleVex's
 ' public calls, against the stand-in node. Node 1 is product 172, 2 is 164, 3 is 162, 4 is 165.
 Public Class ApplicationTests
 

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Job 20: the configuration window (frmCfgFlash) and the network settings dialog (frmCfgIP),
+' The configuration window (frmCfgFlash) and the network settings dialog (frmCfgIP),
 ' through the forms' own controls, against the stand-in node.
 Public Class CfgFlashTests
 

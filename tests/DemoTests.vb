@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Job 19: the program's main window, through its own controls.
+' The program's main window, through its own controls.
 Public Class DemoTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Job 5: updating a node's firmware from an S19 file, against the stand-in node.
+' Updating a node's firmware from an S19 file, against the stand-in node.
 Public Class FlashTests
 
     ''' <summary>

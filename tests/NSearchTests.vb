@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Jobs 21 to 23: the fingerprint window (frmNSearch) and NSDK, with the SDK stand-in and, for the
+' The fingerprint window (frmNSearch) and NSDK, with the SDK stand-in and, for the
 ' module, the stand-in node.
 Public Class NSearchTests
 

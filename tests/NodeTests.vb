@@ -1,4 +1,5 @@
-' Jobs 3, 6, 7 and 18 through GalleVex's public calls, against the stand-in node.
+' Scanning, node configuration, node control and the log, through GalleVex's public calls, against the
+' stand-in node.
 Public Class NodeTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Job 1 (open and close a UDP port) and job 2 (open a COM port), through GalleVex's public calls.
+' Opening and closing a UDP port, and opening a COM port, through GalleVex's public calls.
 Public Class PortTests
 
     <Fact>

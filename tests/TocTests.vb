@@ -1,4 +1,4 @@
-' Job 16: TOC card sectors.
+' TOC card sectors.
 Public Class TocTests
 
     Private Shared Function Sectors(ByVal sKind As String, ByVal sUserId As String, ByVal sTemplate As String, ByRef s As String()) As Byte

@@ -668,7 +668,7 @@ ERR_HANDLE:
 
     Public Function HotReset(ByVal uiAddressTo As UInteger) As Byte
         Dim uiIdxNetwork As Integer
-        Dim uiWaitTime_ms As UInteger
+        Dim uiWaitTime_ds As UInteger
         Dim sParameter As String
         Dim ucRet As Byte
 
@@ -687,8 +687,8 @@ ERR_HANDLE:
             ' The product's uiNodeResetTime_ds value is passed unchanged to NetworkScan_Suspend.
             ' If the index or the KNet id is out of range, the error handler returns 255 even
             ' though the reset command itself already returned 0.
-            uiWaitTime_ms = m_ProductList(m_NodeArray(uiIdxNetwork).ucKNet_Id).uiNodeResetTime_ds
-            Call NetworkScan_Suspend(uiWaitTime_ms)
+            uiWaitTime_ds = m_ProductList(m_NodeArray(uiIdxNetwork).ucKNet_Id).uiNodeResetTime_ds
+            Call NetworkScan_Suspend(uiWaitTime_ds)
         End If
         Return (ucRet)
         Exit Function
@@ -699,7 +699,7 @@ ERR_HANDLE:
 
     Public Function HotReset(ByVal sEUI64 As String) As Byte
         Dim uiIdxNetwork As Integer
-        Dim uiWaitTime_ms As UInteger
+        Dim uiWaitTime_ds As UInteger
         Dim sParameter As String
         Dim ucRet As Byte
 
@@ -714,8 +714,8 @@ ERR_HANDLE:
         ' returns 255 after the reset was already sent.
         If ucRet = 0 Then
             Call bSeekFirstNodeConnectedByEUI64(sEUI64, uiIdxNetwork)
-            uiWaitTime_ms = m_ProductList(m_NodeArray(uiIdxNetwork).ucKNet_Id).uiNodeResetTime_ds
-            Call NetworkScan_Suspend(uiWaitTime_ms)
+            uiWaitTime_ds = m_ProductList(m_NodeArray(uiIdxNetwork).ucKNet_Id).uiNodeResetTime_ds
+            Call NetworkScan_Suspend(uiWaitTime_ds)
         End If
         Return (ucRet)
         Exit Function
