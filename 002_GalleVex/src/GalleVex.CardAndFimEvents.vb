@@ -17,104 +17,104 @@ Partial Public Class GalleVex
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucErrCode) & HEX2_Q(ucCardType) & HEX2_Q(ucSAK)
         ' Message numbers 1040 through 1070 give one number to each answer kind. Several answers
         ' have identical layouts, so only this number tells their payloads apart.
-        bMSG_QUEUE_EventPutAndSignal(1040UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareSelect, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareHalt(uiAddress As UInt32, sEUI64 As String, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1041UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareHalt, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareWakeUp(uiAddress As UInt32, sEUI64 As String, ucErrCode As Byte, sData As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucErrCode) & STR_Q(sData)
-        bMSG_QUEUE_EventPutAndSignal(1042UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareWakeUp, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareLogin(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1043UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareLogin, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareBlockRead(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte, sData As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode) & STR_Q(sData)
-        bMSG_QUEUE_EventPutAndSignal(1044UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareBlockRead, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareBlockWrite(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1045UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareBlockWrite, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareBlockBackUp(uiAddress As UInt32, sEUI64 As String, ucBlockNumberFrom As Byte, ucBlockNumberTo As Byte, ucErrCode As Byte)
         ' From is written before To. The decoder reads them in the same order, so swapping either
         ' side reverses the reported copy direction.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumberFrom) & HEX2_Q(ucBlockNumberTo) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1046UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareBlockBackUp, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareSectorRead(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte, sData As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode) & STR_Q(sData)
-        bMSG_QUEUE_EventPutAndSignal(1047UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareSectorRead, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareSectorWrite(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
         ' Same layout as block write, value write, increment and decrement (address, EUI64, block,
         ' error code). Only the number 1048 tells this payload apart.
-        bMSG_QUEUE_EventPutAndSignal(1048UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareSectorWrite, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareValueRead(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte, i32Value As Int32, ucAddress As Byte)
         ' The value goes as decimal text through CStr rather than as a hex field, which keeps its
         ' sign. For example, -5 is sent as "-5", and CInt turns it back into -5. The trailing
         ' one-byte ucAddress is separate from the four-byte uiAddress at the front.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode) & STR_Q(CStr(i32Value)) & HEX2_Q(ucAddress)
-        bMSG_QUEUE_EventPutAndSignal(1049UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareValueRead, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareValueWrite(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1050UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareValueWrite, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareValueIncrement(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1051UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareValueIncrement, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareValueDecrement(uiAddress As UInt32, sEUI64 As String, ucBlockNumber As Byte, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumber) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1052UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareValueDecrement, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareValueRestore(uiAddress As UInt32, sEUI64 As String, ucBlockNumberFrom As Byte, ucBlockNumberTo As Byte, ucErrCode As Byte)
         ' Same From, To, error code layout as block backup. The two are told apart only by 1053
         ' versus 1046.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucBlockNumberFrom) & HEX2_Q(ucBlockNumberTo) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1053UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareValueRestore, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareSecurityLevelRead(uiAddress As UInt32, sEUI64 As String, ucSecurityLevel As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucSecurityLevel)
-        bMSG_QUEUE_EventPutAndSignal(1054UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareSecurityLevelRead, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareSecurityLevelWrite(uiAddress As UInt32, sEUI64 As String, ucErrCode As Byte, ucRetryCounter As Byte)
         ' The error code comes before the retry counter, and the decoder reads them in that order.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucErrCode) & HEX2_Q(ucRetryCounter)
-        bMSG_QUEUE_EventPutAndSignal(1055UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareSecurityLevelWrite, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsMifareKeyWrite(uiAddress As UInt32, sEUI64 As String, ucErrCode As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1056UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareKeyWrite, sMsgArg)
     End Sub
     Private Sub RaiseEvent_OnMifareTrack(uiAddress As UInt32, sEUI64 As String, ucTrackType As Byte, sTrack As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucTrackType) & STR_Q(sTrack)
-        bMSG_QUEUE_EventPutAndSignal(1057UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnMifareTrack, sMsgArg)
     End Sub
     Private Sub RaiseEvent_OnTtlTrack(uiAddress As UInt32, sEUI64 As String, ucSource As Byte, ucTrackType As Byte, sTrack As String)
         ' OnTtlTrack, OnRdTrack and AnsRdTrackGet share the layout address, EUI64, source, track
         ' type, track. Source is always written before track type.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucSource) & HEX2_Q(ucTrackType) & STR_Q(sTrack)
-        bMSG_QUEUE_EventPutAndSignal(1058UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnTtlTrack, sMsgArg)
     End Sub
     Private Sub RaiseEvent_OnRdTrack(uiAddress As UInt32, sEUI64 As String, ucSource As Byte, ucTrackType As Byte, sTrack As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucSource) & HEX2_Q(ucTrackType) & STR_Q(sTrack)
-        bMSG_QUEUE_EventPutAndSignal(1059UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnRdTrack, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsRdTrackGet(uiAddress As UInt32, sEUI64 As String, ucSource As Byte, ucTrackType As Byte, sTrack As String)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucSource) & HEX2_Q(ucTrackType) & STR_Q(sTrack)
-        bMSG_QUEUE_EventPutAndSignal(1060UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsRdTrackGet, sMsgArg)
     End Sub
     '282. Finger
     Private Sub RaiseEvent_OnFimFinger(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum)
-        bMSG_QUEUE_EventPutAndSignal(1061UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnFimFinger, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimTransceive(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, ucErrCode As Byte,
                                             uiFimCommand As UInt32, uiFimParam1 As UInt32, uiFimParam2 As UInt32, uiFimDataSize As UInt32, uiFimErrorCode As UInt32,
@@ -131,7 +131,7 @@ Partial Public Class GalleVex
                                 HEX4_Q(uiFimDataSize) &
                                 HEX4_Q(uiFimErrorCode) &
                                 STR_Q(sFimHexData)
-        bMSG_QUEUE_EventPutAndSignal(1062UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimTransceive, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimGetTemplate(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte,
                                              uiFimParam1 As UInt32,
@@ -140,39 +140,39 @@ Partial Public Class GalleVex
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) &
                                 HEX4_Q(uiFimParam1) &
                                 STR_Q(sFimTemplate)
-        bMSG_QUEUE_EventPutAndSignal(1063UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimGetTemplate, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimInstantMatching(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32)
         ' Instant matching, delete all users, enter master mode 2, leave master mode and add user
         ' all share the layout address, EUI64, module number, param1. Only their message numbers
         ' differ.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1)
-        bMSG_QUEUE_EventPutAndSignal(1064UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimInstantMatching, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimDeleteAllUsers(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1)
-        bMSG_QUEUE_EventPutAndSignal(1065UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimDeleteAllUsers, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimDeleteUser(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32, uiFimParam2 As UInt32)
         ' Param1 is written before param2. Verify user uses the same layout under 1070.
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1) & HEX4_Q(uiFimParam2)
-        bMSG_QUEUE_EventPutAndSignal(1066UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimDeleteUser, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimEnterMasterMode2(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1)
-        bMSG_QUEUE_EventPutAndSignal(1067UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimEnterMasterMode2, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimLeaveMasterMode(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1)
-        bMSG_QUEUE_EventPutAndSignal(1068UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimLeaveMasterMode, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimAddUser(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1)
-        bMSG_QUEUE_EventPutAndSignal(1069UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimAddUser, sMsgArg)
     End Sub
     Private Sub RaiseEvent_AnsFimVerifyUser(uiAddress As UInt32, sEUI64 As String, ucFimNum As Byte, uiFimParam1 As UInt32, uiFimParam2 As UInt32)
         Dim sMsgArg As String = HEX4_Q(uiAddress) & STR_Q(sEUI64) & HEX2_Q(ucFimNum) & HEX4_Q(uiFimParam1) & HEX4_Q(uiFimParam2)
-        bMSG_QUEUE_EventPutAndSignal(1070UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimVerifyUser, sMsgArg)
     End Sub
 #End Region
 

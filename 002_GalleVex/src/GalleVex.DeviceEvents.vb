@@ -26,7 +26,7 @@ Partial Public Class GalleVex
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sOpenFrame)
         ' 1082 is the queue type that identifies this message. It must stay distinct from
         ' every other type code in this class, or the message is decoded as the wrong event.
-        bMSG_QUEUE_EventPutAndSignal(1082UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnOpenEvent, sMsgArg)
 
     End Sub
     ''' <summary>
@@ -61,7 +61,7 @@ Partial Public Class GalleVex
 
         ' Same layout as OnOpenEvent. Only the type code 1083 tells the two apart.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sOpenFrame)
-        bMSG_QUEUE_EventPutAndSignal(1083UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOpenTransceive, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOpenTransceive(ByVal sMsgArg As String)
@@ -91,7 +91,7 @@ Partial Public Class GalleVex
 
         ' Only the address and EUI64 are queued for this event.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-        bMSG_QUEUE_EventPutAndSignal(1084UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOpenSend, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOpenSend(ByVal sMsgArg As String)
@@ -115,7 +115,7 @@ Partial Public Class GalleVex
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucTocNum) + STR_Q(sUserId) + _
             HEX2_Q(ucIdType) + HEX2_Q(ucIdResult) + STR_Q(sUID)
         ' Type code 1085 must stay unique within this class.
-        bMSG_QUEUE_EventPutAndSignal(1085UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnTocIdent, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_OnTocIdent(ByVal sMsgArg As String)
@@ -154,7 +154,7 @@ Partial Public Class GalleVex
 
         ' uiRecNum is written as a second HEX4 after the EUI64 string.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiRecNum)
-        bMSG_QUEUE_EventPutAndSignal(1086UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserNum, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserNum(ByVal sMsgArg As String)
@@ -181,7 +181,7 @@ Partial Public Class GalleVex
         Dim sMsgArg As String
 
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiUserId)
-        bMSG_QUEUE_EventPutAndSignal(1087UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserGet, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserGet(ByVal sMsgArg As String)
@@ -210,7 +210,7 @@ Partial Public Class GalleVex
         ' The BOOL field is last. bBOOL_Get in the decoder must come after the second HEX4
         ' read.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiUserId) + BOOL_Q(bIsOk)
-        bMSG_QUEUE_EventPutAndSignal(1088UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserCheck, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserCheck(ByVal sMsgArg As String)
@@ -241,7 +241,7 @@ Partial Public Class GalleVex
         ' Same layout as AnsOfflineUserCheck and AnsOfflineUserDel. Only the type code 1089
         ' distinguishes them.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiUserId) + BOOL_Q(bIsOk)
-        bMSG_QUEUE_EventPutAndSignal(1089UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserAdd, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserAdd(ByVal sMsgArg As String)
@@ -271,7 +271,7 @@ Partial Public Class GalleVex
         ' Same layout as Add and Check. 1090 is the only thing that routes this message to the
         ' Del event.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiUserId) + BOOL_Q(bIsOk)
-        bMSG_QUEUE_EventPutAndSignal(1090UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserDel, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserDel(ByVal sMsgArg As String)
@@ -300,7 +300,7 @@ Partial Public Class GalleVex
         ' No user ID here. The BOOL follows the EUI64 directly, so the decoder must not read a
         ' HEX4 before it.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + BOOL_Q(bIsOk)
-        bMSG_QUEUE_EventPutAndSignal(1091UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineUserDelAll, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineUserDelAll(ByVal sMsgArg As String)
@@ -326,7 +326,7 @@ Partial Public Class GalleVex
         Dim sMsgArg As String
 
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiNumberOfLogs)
-        bMSG_QUEUE_EventPutAndSignal(1092UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineLogGetNumber, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineLogGetNumber(ByVal sMsgArg As String)
@@ -354,7 +354,7 @@ Partial Public Class GalleVex
         ' Same layout as AnsOfflineLogGetNumber. The two are told apart only by their type
         ' codes, 1092 and 1093.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiNumberOfLogs)
-        bMSG_QUEUE_EventPutAndSignal(1093UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineLogGotoFirst, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineLogGotoFirst(ByVal sMsgArg As String)
@@ -383,7 +383,7 @@ Partial Public Class GalleVex
 
         ' Same layout as OnOfflineLog, which uses 1096. Keep the two codes distinct.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiNumberOfLogs) + STR_Q(sLog)
-        bMSG_QUEUE_EventPutAndSignal(1094UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineLogRead, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineLogRead(ByVal sMsgArg As String)
@@ -410,7 +410,7 @@ Partial Public Class GalleVex
         Dim sMsgArg As String
 
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-        bMSG_QUEUE_EventPutAndSignal(1095UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsOfflineLogEraseAll, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsOfflineLogEraseAll(ByVal sMsgArg As String)
@@ -438,7 +438,7 @@ Partial Public Class GalleVex
         ' Same fields as AnsOfflineLogRead, but queued as an unsolicited notification under
         ' its own code, 1096.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX4_Q(uiNumberOfLogs) + STR_Q(sLog)
-        bMSG_QUEUE_EventPutAndSignal(1096UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnOfflineLog, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_OnOfflineLog(ByVal sMsgArg As String)
@@ -501,7 +501,7 @@ Partial Public Class GalleVex
             HEX4_Q(uiFimParam1) + STR_Q(sFimUserIdent) + HEX2_Q(ucFimTemplateIdx)
         ' The FIM codes in this region are not in declaration order (1072 here, 1071 below).
         ' Match codes by value, not by position.
-        bMSG_QUEUE_EventPutAndSignal(1072UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimIdentifyUser, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsFimIdentifyUser(ByVal sMsgArg As String)
@@ -538,7 +538,7 @@ Partial Public Class GalleVex
         ' count.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucFimNum) + _
             HEX4_Q(uiFimParam1) + HEX4_Q(uiFimNumberOfUsers)
-        bMSG_QUEUE_EventPutAndSignal(1071UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimGetNumberOfUsers, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsFimGetNumberOfUsers(ByVal sMsgArg As String)
@@ -574,7 +574,7 @@ Partial Public Class GalleVex
         ' the two events. A swapped code still decodes cleanly but raises the wrong event.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucFimNum) + _
             HEX4_Q(uiFimParam1) + HEX4_Q(uiFimParam2)
-        bMSG_QUEUE_EventPutAndSignal(1073UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimGetFirmwareVersion, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsFimGetFirmwareVersion(ByVal sMsgArg As String)
@@ -608,7 +608,7 @@ Partial Public Class GalleVex
         ' Same layout as AnsFimGetFirmwareVersion. See the note on its type code.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucFimNum) + _
             HEX4_Q(uiFimParam1) + HEX4_Q(uiFimParam2)
-        bMSG_QUEUE_EventPutAndSignal(1074UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsFimGetDeviceInfo, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsFimGetDeviceInfo(ByVal sMsgArg As String)
@@ -644,7 +644,7 @@ Partial Public Class GalleVex
 
         ' ucSource is queued as HEX2 and sData as a string, in that order.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucSource) + STR_Q(sData)
-        bMSG_QUEUE_EventPutAndSignal(1075UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnUartReceive, sMsgArg)
 
     End Sub
     ''' <summary>
@@ -682,7 +682,7 @@ Partial Public Class GalleVex
         ' Two HEX2 fields in a row. Reading them in the wrong order swaps the port and the
         ' error code without any parse failure.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucSource) + HEX2_Q(ucErrCode)
-        bMSG_QUEUE_EventPutAndSignal(1076UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsUartSend, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_AnsUartSend(ByVal sMsgArg As String)
@@ -714,7 +714,7 @@ Partial Public Class GalleVex
 
         ' The key echo travels as a string field after the EUI64.
         sMsgArg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sKey)
-        bMSG_QUEUE_EventPutAndSignal(1077UI, sMsgArg)
+        bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnKeyboardEcho, sMsgArg)
 
     End Sub
     Private Sub KProd_Thread_Event_OnKeyboardEcho(ByVal sMsgArg As String)

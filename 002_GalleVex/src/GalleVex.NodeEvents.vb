@@ -42,7 +42,7 @@ Partial Public Class GalleVex
     ' Same four-field layout as the connect and overflow events, so only the event code tells them
     ' apart. The codes must stay distinct for each one to reach its own handler.
     sMsg = HEX4_Q(uiAddress) + HEX2_Q(ucRange) + HEX2_Q(ucKNET_Id) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1002UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_NodeDisconnected, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_NodeDisconnected(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -62,7 +62,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + HEX2_Q(ucRange) + HEX2_Q(ucKNET_Id) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1003UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_NodeConnectionOverflow, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_NodeConnectionOverflow(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -82,7 +82,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress)
-    bMSG_QUEUE_EventPutAndSignal(1004UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AddressConflictDetected, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AddressConflictDetected(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -95,7 +95,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress)
-    bMSG_QUEUE_EventPutAndSignal(1005UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AddressConflictSolved, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AddressConflictSolved(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -112,7 +112,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1006UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_EUI64ConflictDetected, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_EUI64ConflictDetected(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -125,7 +125,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1007UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_EUI64ConflictSolved, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_EUI64ConflictSolved(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -142,7 +142,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = BOOL_Q(bAddressConflictsDetected) + BOOL_Q(bEUI64ConflictsDetected)
-    bMSG_QUEUE_EventPutAndSignal(1008UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_FastScanCompleted, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_FastScanCompleted(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -159,7 +159,7 @@ Partial Public Class GalleVex
     ' The string sits between fields, so its encoding must mark its own end for the reader to find
     ' ucErrCode after it. The error code is packed last and must be read last.
     sMsg = HEX4_Q(uiAddress) + HEX2_Q(ucRange) + HEX2_Q(ucKNET_Id) + STR_Q(sEUI64) + HEX2_Q(ucErrCode)
-    bMSG_QUEUE_EventPutAndSignal(1009UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_InstructionCancelled, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_InstructionCancelled(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -180,7 +180,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = ""
-    bMSG_QUEUE_EventPutAndSignal(1010UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_ChangeNodeAddressDone, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_ChangeNodeAddressDone(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -195,7 +195,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX2_Q(ucErrCode)
-    bMSG_QUEUE_EventPutAndSignal(1011UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_ChangeNodeAddressCancelled, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_ChangeNodeAddressCancelled(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -208,7 +208,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = ""
-    bMSG_QUEUE_EventPutAndSignal(1012UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_SolveAllAddressConflictsDone, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_SolveAllAddressConflictsDone(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -219,7 +219,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX2_Q(ucErrCode)
-    bMSG_QUEUE_EventPutAndSignal(1013UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_SolveAllAddressConflictsCancelled, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_SolveAllAddressConflictsCancelled(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -236,7 +236,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX2_Q(ucPercentageDone)
-    bMSG_QUEUE_EventPutAndSignal(1014UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_UpdateNodeFlashProgress, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_UpdateNodeFlashProgress(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -249,7 +249,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = ""
-    bMSG_QUEUE_EventPutAndSignal(1015UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_UpdateNodeFlashDone, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_UpdateNodeFlashDone(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -260,7 +260,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX2_Q(ucErrCode)
-    bMSG_QUEUE_EventPutAndSignal(1016UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_UpdateNodeFlashCancelled, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_UpdateNodeFlashCancelled(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -277,7 +277,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucCMD_0) + HEX2_Q(ucCMD_1) + HEX2_Q(ucErrorType)
-    bMSG_QUEUE_EventPutAndSignal(1017UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsError, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsError(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -298,7 +298,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sFrame)
-    bMSG_QUEUE_EventPutAndSignal(1018UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnGenericEvent, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_OnGenericEvent(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -317,7 +317,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1019UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsTestNodeLink, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsTestNodeLink(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -331,7 +331,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1020UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsHotReset, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsHotReset(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -348,7 +348,7 @@ Partial Public Class GalleVex
     ' version, so the order address, EUI64, flash number, level, version, boot mode must match the
     ' reader exactly.
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucFlashNumber) + HEX2_Q(ucNLevel) + STR_Q(sVersion) + HEX2_Q(ucBootModeIndex)
-    bMSG_QUEUE_EventPutAndSignal(1021UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsGetFwVersion, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsGetFwVersion(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -368,7 +368,7 @@ Partial Public Class GalleVex
     ' The parameter block is carried as one string after the start index. The reader takes it as a
     ' whole and does not split it into single parameters.
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucEepromNumber) + HEX4_Q(uiStartIdx) + STR_Q(sParameters)
-    bMSG_QUEUE_EventPutAndSignal(1022UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsReadCFG, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsReadCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -387,7 +387,7 @@ Partial Public Class GalleVex
     ' Layout is address, EUI64, EEPROM number, parameter index. The reader takes both HEX4 fields
     ' with the same getter, so swapping them would not be detected.
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucEepromNumber) + HEX4_Q(uiParameterIdx)
-    bMSG_QUEUE_EventPutAndSignal(1023UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsWriteCFG, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsWriteCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -406,7 +406,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucEepromNumber)
-    bMSG_QUEUE_EventPutAndSignal(1024UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsLoadFactoryCFG, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsLoadFactoryCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -421,7 +421,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1025UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsStoreCFG, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsStoreCFG(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -439,7 +439,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucQuery) + STR_Q(sInfo)
-    bMSG_QUEUE_EventPutAndSignal(1026UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsGetKosInfo, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsGetKosInfo(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -455,7 +455,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sData)
-    bMSG_QUEUE_EventPutAndSignal(1027UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMyHardwareLoopBack, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsMyHardwareLoopBack(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -474,7 +474,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucLedNum) + HEX2_Q(ucMode) + HEX2_Q(ucColor) + HEX2_Q(ucTime_ds)
-    bMSG_QUEUE_EventPutAndSignal(1028UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutLedOperate, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutLedOperate(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -498,7 +498,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucBuzzerNum) + HEX2_Q(ucMode) + HEX2_Q(ucTime_ds)
-    bMSG_QUEUE_EventPutAndSignal(1029UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutBuzzerOperate, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutBuzzerOperate(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -515,7 +515,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucRelayNum) + HEX2_Q(ucMode) + HEX2_Q(ucTime_ds)
-    bMSG_QUEUE_EventPutAndSignal(1030UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutRelayOperate, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutRelayOperate(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -532,7 +532,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucDinValue)
-    bMSG_QUEUE_EventPutAndSignal(1031UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutDigitalInputGet, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutDigitalInputGet(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -551,7 +551,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucDinValue)
-    bMSG_QUEUE_EventPutAndSignal(1032UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_OnInOutDigitalInputGetEcho, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_OnInOutDigitalInputGetEcho(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -570,7 +570,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucLedNum)
-    bMSG_QUEUE_EventPutAndSignal(1033UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutLedSwitchOn, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutLedSwitchOn(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -585,7 +585,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucLedNum)
-    bMSG_QUEUE_EventPutAndSignal(1034UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutLedSwitchOff, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutLedSwitchOff(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -600,7 +600,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucRelayNum)
-    bMSG_QUEUE_EventPutAndSignal(1035UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutRelaySwitchOn, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutRelaySwitchOn(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -615,7 +615,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucRelayNum)
-    bMSG_QUEUE_EventPutAndSignal(1036UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsInOutRelaySwitchOff, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsInOutRelaySwitchOff(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -630,7 +630,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1037UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsRtcWrite, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsRtcWrite(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -648,7 +648,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + STR_Q(sTime)
-    bMSG_QUEUE_EventPutAndSignal(1038UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsRtcRead, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsRtcRead(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -668,7 +668,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1078UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsDisplayWrite, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsDisplayWrite(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -682,7 +682,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1079UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsDisplayClear, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsDisplayClear(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -696,7 +696,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1080UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsDisplayBacklitSwitchOn, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsDisplayBacklitSwitchOn(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -710,7 +710,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64)
-    bMSG_QUEUE_EventPutAndSignal(1081UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsDisplayBacklitSwitchOff, sMsg)
   End Sub
   Private Sub KProd_Thread_Event_AnsDisplayBacklitSwitchOff(ByVal sMsgArg As String)
     'Thread: Read Thread Events Message 
@@ -729,7 +729,7 @@ Partial Public Class GalleVex
     'aggiunge l'evento con i dati accodato nella queue cio' che necessita
     Dim sMsg As String
     sMsg = HEX4_Q(uiAddress) + STR_Q(sEUI64) + HEX2_Q(ucErrCode) + STR_Q(sATQA) + HEX2_Q(ucCardType) + HEX2_Q(ucSAK) + STR_Q(sData)
-    bMSG_QUEUE_EventPutAndSignal(1039UI, sMsg)
+    bMSG_QUEUE_EventPutAndSignal(MSG_QUEUE_TYPE_AnsMifareATQA_UID_Get, sMsg)
   End Sub
 
 #End Region
