@@ -389,7 +389,7 @@ Partial Public Class GalleVex
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            24, _
+                            PROD_EXE_CMD_0_RD, _
                             sArg, _
                             True, _
                             False)
@@ -404,7 +404,7 @@ Partial Public Class GalleVex
                         "E"c, _
                         0, _
                         sEUI64, _
-                        24, _
+                        PROD_EXE_CMD_0_RD, _
                         sArg, _
                         True, _
                         False)
@@ -427,8 +427,7 @@ Partial Public Class GalleVex
         For uiPos = 1 To Len(sData)
             sArg &= Hex2(Asc(Mid(sData, uiPos, 1)))
         Next uiPos
-        ' &H19 (25) is passed where the fingerprint commands pass PROD_EXE_CMD_0_FIM.
-        UartSend = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H19, sArg, True, False)
+        UartSend = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Uart, sArg, True, False)
         Exit Function
 L0:
         UartSend = &HFF
@@ -445,7 +444,7 @@ L0:
         For uiPos = 1 To Len(sData)
             sArg &= Hex2(Asc(Mid(sData, uiPos, 1)))
         Next uiPos
-        UartSend = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H19, sArg, True, False)
+        UartSend = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Uart, sArg, True, False)
         Exit Function
 L0:
         UartSend = &HFF
@@ -464,7 +463,7 @@ L0:
         ' The frame is appended unchanged after subcommand 2. It is not checked or converted, so
         ' the caller must pass it already hex-encoded.
         sArg = Hex2(2) & sOpenFrame
-        OpenTransceive = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1B, sArg, True, False)
+        OpenTransceive = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Open, sArg, True, False)
         Exit Function
 L0:
         OpenTransceive = &HFF
@@ -477,7 +476,7 @@ L0:
 
         On Error GoTo L0
         sArg = Hex2(2) & sOpenFrame
-        OpenTransceive = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1B, sArg, True, False)
+        OpenTransceive = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Open, sArg, True, False)
         Exit Function
 L0:
         OpenTransceive = &HFF
@@ -493,7 +492,7 @@ L0:
         ' This is the same as OpenTransceive except that it uses subcommand 3 and passes False as
         ' the sixth queue argument.
         sArg = Hex2(3) & sOpenFrame
-        OpenSend = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1B, sArg, False, False)
+        OpenSend = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Open, sArg, False, False)
         Exit Function
 L0:
         OpenSend = &HFF
@@ -506,7 +505,7 @@ L0:
 
         On Error GoTo L0
         sArg = Hex2(3) & sOpenFrame
-        OpenSend = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1B, sArg, False, False)
+        OpenSend = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Open, sArg, False, False)
         Exit Function
 L0:
         OpenSend = &HFF
@@ -572,7 +571,7 @@ L0:
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            &H1D, _
+                            PROD_EXE_CMD_0_Offline, _
                             sArg, _
                             True, _
                             False)
@@ -586,7 +585,7 @@ L0:
                         "E"c, _
                         0, _
                         sEUI64, _
-                        &H1D, _
+                        PROD_EXE_CMD_0_Offline, _
                         sArg, _
                         True, _
                         False)
@@ -597,27 +596,27 @@ L0:
         Dim sArg As String
         ' Subcommand 17 followed by the user ID in four-hex-digit form.
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserGet) & Hex4(uiUserId) 'subcommand
-        OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
+        OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
 
     Public Function OfflineUserGet(ByVal sEUI64 As String, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserGet) & Hex4(uiUserId) 'subcommand
-        OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
+        OfflineUserGet = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
     Public Function OfflineUserCheck(ByVal uiAddressTo As UInteger, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 18, with the same ID encoding as OfflineUserGet.
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserChk) & Hex4(uiUserId)
-        OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
+        OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
     Public Function OfflineUserCheck(ByVal sEUI64 As String, _
                             ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserChk) & Hex4(uiUserId)
-        OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
+        OfflineUserCheck = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
 
 
@@ -626,14 +625,14 @@ L0:
         Dim sArg As String
         ' Subcommand 19 adds the user ID to the offline list.
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserAdd) & Hex4(uiUserId)
-        OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
+        OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Offline, sArg, True, False)
 
     End Function
     Public Function OfflineUserAdd(ByVal sEUI64 As String, _
                                 ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserAdd) & Hex4(uiUserId)
-        OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
+        OfflineUserAdd = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Offline, sArg, True, False)
 
     End Function
 
@@ -642,25 +641,25 @@ L0:
         Dim sArg As String
         ' Subcommand 20 removes a single user ID.
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserDel) & Hex4(uiUserId)
-        OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
+        OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
     Public Function OfflineUserDel(ByVal sEUI64 As String, _
                                    ByVal uiUserId As UInteger) As Byte
         Dim sArg As String
         sArg = Hex2(PROD_EXE_CMD_1_Offline_UserDel) & Hex4(uiUserId)
-        OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
+        OfflineUserDel = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
 
     Public Function OfflineUserDelAll(ByVal uiAddressTo As UInteger) As Byte
         Dim sArg As String
         ' Subcommand 21 takes no user ID and clears the whole offline user list.
         sArg = Hex2(21) 'subcommand
-        OfflineUserDelAll = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", &H1D, sArg, True, False)
+        OfflineUserDelAll = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
     Public Function OfflineUserDelAll(ByVal sEUI64 As String) As Byte
         Dim sArg As String
         sArg = Hex2(21) 'subcommand
-        OfflineUserDelAll = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, &H1D, sArg, True, False)
+        OfflineUserDelAll = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_Offline, sArg, True, False)
     End Function
 
     Public Function OfflineLogGetNumber( _
@@ -673,7 +672,7 @@ L0:
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            &H1D, _
+                            PROD_EXE_CMD_0_Offline, _
                             sArg, _
                             True, _
                             False)
@@ -687,7 +686,7 @@ L0:
                         "E"c, _
                         0, _
                         sEUI64, _
-                        &H1D, _
+                        PROD_EXE_CMD_0_Offline, _
                         sArg, _
                         True, _
                         False)
@@ -704,7 +703,7 @@ L0:
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            &H1D, _
+                            PROD_EXE_CMD_0_Offline, _
                             sArg, _
                             True, _
                             False)
@@ -718,7 +717,7 @@ L0:
                         "E"c, _
                         0, _
                         sEUI64, _
-                        &H1D, _
+                        PROD_EXE_CMD_0_Offline, _
                         sArg, _
                         True, _
                         False)
@@ -733,7 +732,7 @@ L0:
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            &H1D, _
+                            PROD_EXE_CMD_0_Offline, _
                             sArg, _
                             True, _
                             False)
@@ -747,7 +746,7 @@ L0:
                         "E"c, _
                         0, _
                         sEUI64, _
-                        &H1D, _
+                        PROD_EXE_CMD_0_Offline, _
                         sArg, _
                         True, _
                         False)
@@ -763,7 +762,7 @@ L0:
                             "A"c, _
                             uiAddressTo, _
                             "", _
-                            &H1D, _
+                            PROD_EXE_CMD_0_Offline, _
                             sArg, _
                             True, _
                             False)
@@ -777,7 +776,7 @@ L0:
                         "E"c, _
                         0, _
                         sEUI64, _
-                        &H1D, _
+                        PROD_EXE_CMD_0_Offline, _
                         sArg, _
                         True, _
                         False)

@@ -651,7 +651,7 @@ ERR_HANDLE:
 
         sParameter = ""
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 0, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_TestNodeLink, sParameter, True, False))
 
     End Function
 
@@ -662,7 +662,7 @@ ERR_HANDLE:
 
         sParameter = ""
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 0, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_TestNodeLink, sParameter, True, False))
 
     End Function
 
@@ -677,7 +677,7 @@ ERR_HANDLE:
 
         sParameter = "FF"
         'EXPORTED FUNCTION
-        ucRet = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 1, sParameter, False, False)
+        ucRet = Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_HotReset, sParameter, False, False)
 
         ' The node lookup and the scan suspension run only when the reset command returned 0. The
         ' Boolean result of bSeekFirstNodeConnectedByAddress is not checked, so the wait time
@@ -708,7 +708,7 @@ ERR_HANDLE:
 
         sParameter = "FF"
         'EXPORTED FUNCTION
-        ucRet = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 1, sParameter, False, False)
+        ucRet = Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_HotReset, sParameter, False, False)
 
         ' Same as the address overload: the seek result is not checked, and an out-of-range index
         ' returns 255 after the reset was already sent.
@@ -735,7 +735,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucFlashNumber) & KLib.Hex2(ucNlevel)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 2, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_GetFwVersion, sParameter, True, False))
 
     End Function
 
@@ -746,7 +746,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucFlashNumber) & KLib.Hex2(ucNlevel)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 2, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_GetFwVersion, sParameter, True, False))
 
     End Function
 
@@ -762,7 +762,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber) & KLib.Hex4(uiStartIdx) & KLib.Hex2(ucLen)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 5, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_ReadCfg, sParameter, True, False))
 
     End Function
 
@@ -774,7 +774,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber) & KLib.Hex4(uiStartIdx) & KLib.Hex2(ucLen)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 5, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_ReadCfg, sParameter, True, False))
 
     End Function
 
@@ -789,7 +789,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber) & KLib.Hex4(uiParameterIdx) & KLib.Hex2(ucParameterValue)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 4, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_WriteCfg, sParameter, True, False))
 
     End Function
 
@@ -800,7 +800,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber) & KLib.Hex4(uiParameterIdx) & KLib.Hex2(ucParameterValue)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 4, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_WriteCfg, sParameter, True, False))
 
     End Function
 
@@ -815,7 +815,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 6, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_LoadFactoryCFG, sParameter, True, False))
 
     End Function
 
@@ -827,7 +827,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucEepromNumber)
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 6, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_LoadFactoryCFG, sParameter, True, False))
 
     End Function
 
@@ -841,7 +841,7 @@ ERR_HANDLE:
 
         sParameter = ""
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 8, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_StoreCFG, sParameter, True, False))
 
     End Function
 
@@ -852,7 +852,7 @@ ERR_HANDLE:
 
         sParameter = ""
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 8, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_StoreCFG, sParameter, True, False))
 
     End Function
 
@@ -868,7 +868,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucQuery) & sQueryPar
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 7, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_GetKosInfo, sParameter, True, False))
 
     End Function
 
@@ -880,7 +880,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucQuery) & sQueryPar
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 7, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_GetKosInfo, sParameter, True, False))
 
     End Function
 #End Region
@@ -906,7 +906,7 @@ ERR_HANDLE:
 
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 16, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_MyHardware, sParameter, True, False))
 
         Exit Function
 
@@ -928,7 +928,7 @@ ERR_HANDLE:
         Next
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 16, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_MyHardware, sParameter, True, False))
 
         Exit Function
 
@@ -952,7 +952,7 @@ ERR_HANDLE:
         ' units.
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutLedOperate(ByVal sEUI64 As String, ByVal ucLedNum As Byte, ByVal ucMode As Byte, ByVal ucColor As Byte, ByVal ucTime_ds As Byte) As Byte
@@ -963,7 +963,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutBuzzerOperate(ByVal uiAddressTo As UInteger, ByVal ucBuzzerNum As Byte, ByVal ucMode As Byte, ByVal ucTime_ds As Byte) As Byte
@@ -975,7 +975,7 @@ ERR_HANDLE:
         ' The buzzer layout has no color field. It is sub-command, buzzer number, mode, time.
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucBuzzerNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutBuzzerOperate(ByVal sEUI64 As String, ByVal ucBuzzerNum As Byte, ByVal ucMode As Byte, ByVal ucTime_ds As Byte) As Byte
@@ -986,7 +986,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucBuzzerNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutRelayOperate(ByVal uiAddressTo As UInteger, ByVal ucRelayNum As Byte, ByVal ucMode As Byte, ByVal ucTime_ds As Byte) As Byte
@@ -997,7 +997,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
 
     End Function
 
@@ -1009,7 +1009,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutDigitalInputGet(ByVal uiAddressTo As UInteger) As Byte
@@ -1021,7 +1021,7 @@ ERR_HANDLE:
         ' Only the sub-command byte is sent.
         sParameter = KLib.Hex2(ucCommand)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutDigitalInputGet(ByVal sEUI64 As String) As Byte
@@ -1032,7 +1032,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutLedSwitchOn(ByVal uiAddressTo As UInteger, ByVal ucLedNum As Byte, ByVal ucMode As Byte, ByVal ucColor As Byte) As Byte
@@ -1047,7 +1047,7 @@ ERR_HANDLE:
         ' color and this byte all 0.
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(1)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutLedSwitchOn(ByVal sEUI64 As String, ByVal ucLedNum As Byte, ByVal ucMode As Byte, ByVal ucColor As Byte) As Byte
@@ -1060,7 +1060,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(1)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutLedSwitchOff(ByVal uiAddressTo As UInteger, ByVal ucLedNum As Byte) As Byte
@@ -1081,7 +1081,7 @@ ERR_HANDLE:
         ' 0.
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(ucTime)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutLedSwitchOff(ByVal sEUI64 As String, ByVal ucLedNum As Byte) As Byte
@@ -1100,7 +1100,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucLedNum) & KLib.Hex2(ucMode) & KLib.Hex2(ucColor) & KLib.Hex2(ucTime)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutRelaySwitchOn(ByVal uiAddressTo As UInteger, ByVal ucRelayNum As Byte) As Byte
@@ -1118,7 +1118,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucStatus) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutRelaySwitchOn(ByVal sEUI64 As String, ByVal ucRelayNum As Byte) As Byte
@@ -1134,7 +1134,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucStatus) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutRelaySwitchOff(ByVal uiAddressTo As UInteger, ByVal ucRelayNum As Byte) As Byte
@@ -1151,7 +1151,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucStatus) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 
     Public Function InOutRelaySwitchOff(ByVal sEUI64 As String, ByVal ucRelayNum As Byte) As Byte
@@ -1168,7 +1168,7 @@ ERR_HANDLE:
 
         sParameter = KLib.Hex2(ucCommand) & KLib.Hex2(ucRelayNum) & KLib.Hex2(ucStatus) & KLib.Hex2(ucTime_ds)
 
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 17, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_InputOutput, sParameter, True, False))
     End Function
 #End Region
 
@@ -1186,7 +1186,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucCommand)
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 18, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_RealTimeClock, sParameter, True, False))
 
     End Function
 
@@ -1200,7 +1200,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucCommand)
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 18, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_RealTimeClock, sParameter, True, False))
 
     End Function
 
@@ -1216,7 +1216,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucCommand) & sTime
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", 18, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("A"c, uiAddressTo, "", PROD_EXE_CMD_0_RealTimeClock, sParameter, True, False))
     End Function
 
 
@@ -1230,7 +1230,7 @@ ERR_HANDLE:
         sParameter = KLib.Hex2(ucCommand) & sTime
 
         'EXPORTED FUNCTION
-        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, 18, sParameter, True, False))
+        Return (Execution_Instruction_Start_QUEUE_AND_WAIT("E"c, 0, sEUI64, PROD_EXE_CMD_0_RealTimeClock, sParameter, True, False))
     End Function
 
 #End Region
