@@ -162,7 +162,7 @@ Partial Public Class GalleVex
         ' Message type 7 carries this request. A False result means the request was never queued,
         ' and 12 is returned without waiting. A 255 means the wait failed or a runtime error was
         ' raised. Any other value is the code sent back through the queue.
-        If bMSG_QUEUE_MessagePutAndSignal(7, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_OpenPortCom, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             ' strWaitForMsg is cleared first and receives the reply's parameter text. This request
@@ -208,7 +208,7 @@ ERR_HANDLE:
         ' &H1770, and any port up to 65535 fits four hex digits.
         strParameters = HEX4_Q(uiSecNum) & STR_Q(sIP_RemoteAddress) & STR_Q(sSubNetMask) & HEX4_Q(uiLocalPort) & HEX4_Q(uiRemotePort)
         ' Message type 8. Replies and error codes follow the same 12 and 255 rules as OpenPortCom.
-        If bMSG_QUEUE_MessagePutAndSignal(8, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_OpenPortUDP, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -238,7 +238,7 @@ ERR_HANDLE:
         uiSecNum = uiMSG_QUEUE_GetSecNum()
         strParameters = HEX4_Q(uiSecNum)
         ' Message type 9. Only the sequence number is sent.
-        If bMSG_QUEUE_MessagePutAndSignal(9, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_ClosePort, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -268,7 +268,7 @@ ERR_HANDLE:
         uiSecNum = uiMSG_QUEUE_GetSecNum()
         strParameters = HEX4_Q(uiSecNum)
         ' Types 10 here and 11 in StopFastScan carry only the sequence number.
-        If bMSG_QUEUE_MessagePutAndSignal(10, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_DoFastScan, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -297,7 +297,7 @@ ERR_HANDLE:
         'Release mutual exclusion
         uiSecNum = uiMSG_QUEUE_GetSecNum()
         strParameters = HEX4_Q(uiSecNum)
-        If bMSG_QUEUE_MessagePutAndSignal(11, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_StopFastScan, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -358,7 +358,7 @@ ERR_HANDLE:
         ' The period is not checked here against PROD_SCAN_SLOW_CLOCK_PERIOD_MIN_ms (50 ms). It is
         ' queued as given.
         strParameters = HEX4_Q(uiSecNum) & HEX4_Q(uiSlowScanClockPeriod_ms)
-        If bMSG_QUEUE_MessagePutAndSignal(13, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_NetworkScanSetSlowScanClockPeriod, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -387,7 +387,7 @@ ERR_HANDLE:
         'Release mutual exclusion
         uiSecNum = uiMSG_QUEUE_GetSecNum()
         strParameters = HEX4_Q(uiSecNum) & HEX4_Q(uiUpperAddress)
-        If bMSG_QUEUE_MessagePutAndSignal(14, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_NetworkScanSetSlowScanUpperAddress, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -418,7 +418,7 @@ ERR_HANDLE:
         ' The factor is a Byte, 0 to 255, sent in a two-digit HEX2_Q field. The getter reads it
         ' back with ucHEX2_Get.
         strParameters = HEX4_Q(uiSecNum) & HEX2_Q(ucKeepAliveFactor)
-        If bMSG_QUEUE_MessagePutAndSignal(15, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_NetworkScanSetSlowScanKeepAliveFactor, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then
@@ -582,7 +582,7 @@ ERR_HANDLE:
         uiSecNum = uiMSG_QUEUE_GetSecNum()
         ' Message type 20. The compaction flag is sent with BOOL_Q, and it defaults to True.
         strParameters = HEX4_Q(uiSecNum) & BOOL_Q(bDoAddressCompactation)
-        If bMSG_QUEUE_MessagePutAndSignal(20, strParameters) Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_SolveAllAddressConflicts, strParameters) Then
             'Getting response
             strWaitForMsg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSecNum, ucReturnedCode, strWaitForMsg) Then

@@ -357,7 +357,7 @@ Partial Public Class GalleVex
         uiSeqNumber = uiMSG_QUEUE_GetSecNum()
 
         sMsgArg = HEX4_Q(uiSeqNumber) & CHAR_Q(cIndexByAddressOrEUI64) & HEX4_Q(uiAddressTo) & STR_Q(sEUI64) & HEX2_Q(ucOpcode) & STR_Q(sArg) & BOOL_Q(bAnswerExpected) & BOOL_Q(bForceFullProtocol)
-        If bMSG_QUEUE_MessagePutAndSignal(6, sMsgArg) = True Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_Execution_Instruction_Start, sMsgArg) = True Then
 
             sMethArg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSeqNumber, ucMethRet, sMethArg) = True Then
@@ -1042,7 +1042,7 @@ L0:
         ' Message type 19. The fields must match the read order in
         ' KProd_Thread_Execution_ChangeNodeAddress_Start, ending with the new address as HEX4.
         sMsgArg = HEX4_Q(uiSeqNumber) & CHAR_Q(cIndexByAddressOrEUI64) & HEX4_Q(uiAddressTo) & STR_Q(sEUI64) & HEX4_Q(uiAddressNew)
-        If bMSG_QUEUE_MessagePutAndSignal(19, sMsgArg) = True Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_Execution_ChangeNodeAddress_Start, sMsgArg) = True Then
 
             sMethArg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSeqNumber, ucMethRet, sMethArg) = True Then
@@ -1149,7 +1149,7 @@ L0:
         ' Message type 21. The file name travels as a string field after the EUI64, in the order
         ' KProd_Thread_Execution_UpdateNodeFlash_Start reads it.
         sMsgArg = HEX4_Q(uiSeqNumber) & CHAR_Q(cIndexByAddressOrEUI64) & HEX4_Q(uiAddressTo) & STR_Q(sEUI64) & STR_Q(sFilename)
-        If bMSG_QUEUE_MessagePutAndSignal(21, sMsgArg) = True Then
+        If bMSG_QUEUE_MessagePutAndSignal(MSG_QUEUE_TYPE_Execution_UpdateNodeFlash_Start, sMsgArg) = True Then
 
             sMethArg = ""
             If bMSG_QUEUE_MethRetGetAndWaitSignaled(uiSeqNumber, ucMethRet, sMethArg) = True Then
