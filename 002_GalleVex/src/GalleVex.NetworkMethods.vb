@@ -71,7 +71,11 @@ Partial Public Class GalleVex
             End If
 
             'Abort Threads
-            m_oThread.Abort() : m_oThread = Nothing
+            m_oThread.Abort()
+            ' Mono can lose an abort that lands in one of the worker's On Error handlers; the worker
+            ' then waits on its queue for ever and keeps the process alive. Interrupt ends it there.
+            If Not m_oThread.Join(1000) Then m_oThread.Interrupt()
+            m_oThread = Nothing
             ' Like m_oThread above, each worker thread is ended with Abort, which raises
             ' ThreadAbortException inside that thread. They get no other signal to finish here.
             m_oThread_Event.Abort() : m_oThread_Event = Nothing
