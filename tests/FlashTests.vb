@@ -66,7 +66,13 @@ Public Class FlashTests
             Assert.Equal(0, CInt(h.GV.UpdateNodeFlash(1UI, sFile)))
             Assert.Equal(CByte(6), h.WaitFor("UpdateNodeFlashCancelled", 20000)(1))
             sFile = WriteS19(3)     ' F3 needs an F2 newer than the image's
-            Assert.Equal(0, CInt(h.GV.UpdateNodeFlash(1UI, sFile)))
+            ' The cancel event comes just before the job frees the node, which answers busy (9) until then.
+            Dim ucRet As Byte
+            SpinWait.SpinUntil(Function()
+                                   ucRet = h.GV.UpdateNodeFlash(1UI, sFile)
+                                   Return ucRet <> 9
+                               End Function, 5000)
+            Assert.Equal(0, CInt(ucRet))
             Assert.Equal(CByte(7), h.WaitFor("UpdateNodeFlashCancelled", 20000)(1))
             IO.File.Delete(sFile)
         End Using
